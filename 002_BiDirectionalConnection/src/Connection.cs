@@ -269,8 +269,9 @@ namespace BiDirectionalConnection
 				}
 				catch(Exception error)
 				{
+					// A read that fails because Dispose closed the socket is no error to report.
+					if (Continue) ReportError(error.Message, true);
 					Continue = false;
-                    ReportError(error.Message, true);
 				}
 			}
 

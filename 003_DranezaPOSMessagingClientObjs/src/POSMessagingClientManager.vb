@@ -216,7 +216,7 @@ Public Class POSMessagingClientManager
                     ' A new socket and connection are made when either the socket or the
                     ' connection is gone or dropped. Otherwise this pass only sleeps.
                     If (objSocket Is Nothing OrElse Not objSocket.Connected) _
-                        Or (objConnection Is Nothing OrElse objConnection.State = ConnectionState.Disconnected) Then
+                        Or (objConnection Is Nothing OrElse objConnection.State = ConnectionState.csDead) Then
 
                         mobjAppControl.LogMessage("Draneza POS Client Messaging Service", "Connecting to Server.", MessageType.mtDebug)
 
