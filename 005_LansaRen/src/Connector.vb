@@ -2,7 +2,6 @@ Imports LansaRen.net.draneza.epos
 Imports System.Runtime.InteropServices
 
 
-<ClassInterface(ClassInterfaceType.None)>
 <ComClass(Connector.ClassId, Connector.InterfaceId, Connector.EventsId)>
 Public Class Connector
     Public Const ClassId As String = "852b509f-c0da-48e0-909d-355658db6447"
@@ -94,7 +93,7 @@ Public Class Connector
         GetBillDetails = BillDetails
     End Function
 
-    Public Function GetTransactions(ByVal POSLocator As POSLocator, ByVal BillingIDs, ByVal TimeOutSecs As Integer) As Transactions
+    Public Function GetTransactions(ByVal POSLocator As POSLocator, ByVal BillingIDs As Object, ByVal TimeOutSecs As Integer) As Transactions
         Dim VendorEPOSWS As New VendorEPOSWS(URL, TimeOutSecs)
         Dim Transactions As Transactions
         If POSLocator Is Nothing OrElse POSLocator.IsEmpty Then
@@ -111,7 +110,7 @@ Public Class Connector
         GetTransactions = Transactions
     End Function
 
-    Public Function GetBillTransactions(ByVal POSLocator As POSLocator, ByVal BillingIDs, ByVal TimeOutSecs As Integer) As BillTransactions
+    Public Function GetBillTransactions(ByVal POSLocator As POSLocator, ByVal BillingIDs As Object, ByVal TimeOutSecs As Integer) As BillTransactions
         Dim BillTransactions As New BillTransactions
         Dim BillTransaction As BillTransaction
         Dim Transactions As Transactions = GetTransactions(POSLocator, BillingIDs, TimeOutSecs)
@@ -138,7 +137,7 @@ Public Class Connector
         GetBillTransactions = BillTransactions
     End Function
 
-    Public Function GetBillingStatus(ByVal POSLocator As POSLocator, ByVal BillingIDs) As BillingStatusItems
+    Public Function GetBillingStatus(ByVal POSLocator As POSLocator, ByVal BillingIDs As Object) As BillingStatusItems
         Dim VendorEPOSWS As New VendorEPOSWS(URL, DefaultTimeOutSecs)
         Dim BillStatusItemArr As BillingStatusItem()
         If POSLocator Is Nothing OrElse POSLocator.IsEmpty Then

@@ -4,13 +4,13 @@ Public Class frmWS10Config
     Private mblnDirty As Boolean = False
     Private mblnreadOnly As Boolean = False
 
-    Private mobjConfiguration As clsConfiguration
+    Private mobjConfiguration As Configuration
 
     ''' <summary>
     ''' Fills the controls from objConfiguration, shows the form modally, and writes the values back
     ''' into the same object only when OK is chosen and blnReadOnly is False.
     ''' </summary>
-    Public Sub Display(ByVal objConfiguration As clsConfiguration, ByVal blnReadOnly As Boolean)
+    Public Sub Display(ByVal objConfiguration As Configuration, ByVal blnReadOnly As Boolean)
 
         ' Keeps SomethingChanged from setting mblnDirty while controls are filled, so OK stays
         ' disabled until the user edits something.

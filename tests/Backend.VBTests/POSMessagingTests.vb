@@ -128,6 +128,7 @@ Public Class POSMessagingTests
         Dim client As New POSMessagingClientManager()
         client.StartService(New AppControl(folder, WriteIni(folder, "RemotePort=" & server.Port & vbLf & "SleepInterval=0" & vbLf & "LogMode=2")))
         Dim first = server.Accept()
+        Assert.True(SpinWait.SpinUntil(Function() server.HeartBeats >= 1, WAIT_MS))
         first.Dispose()
         Dim second = server.Accept()
         Assert.True(SpinWait.SpinUntil(Function() server.HeartBeats >= 2, WAIT_MS))

@@ -12,7 +12,6 @@ Namespace net.draneza.epos
     <System.Diagnostics.DebuggerStepThroughAttribute()> _
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.8.4084.0")> _
     <System.SerializableAttribute()> _
-    <System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
     <Global.Microsoft.VisualBasic.ComClass(SalesItem.ClassId, SalesItem.InterfaceId, SalesItem.EventsId)> _
     Public Class SalesItem
         ''' <summary>
@@ -312,7 +311,6 @@ Namespace net.draneza.epos
     <System.Diagnostics.DebuggerStepThroughAttribute()> _
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.8.4084.0")> _
     <System.SerializableAttribute()> _
-    <System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
     <Global.Microsoft.VisualBasic.ComClass(AnalysisItem.ClassId, AnalysisItem.InterfaceId, AnalysisItem.EventsId)> _
     Public Class AnalysisItem
         ''' <summary>
@@ -356,7 +354,6 @@ Namespace net.draneza.epos
     <System.Diagnostics.DebuggerStepThroughAttribute()> _
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.8.4084.0")> _
     <System.SerializableAttribute()> _
-    <System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
     <Global.Microsoft.VisualBasic.ComClass(AnalysisLevel.ClassId, AnalysisLevel.InterfaceId, AnalysisLevel.EventsId)> _
     Public Class AnalysisLevel
         Public Const ClassId As String = "3649d127-fe31-4f3c-afae-caa9d1c5a58a"
@@ -407,7 +404,6 @@ Namespace net.draneza.epos
     <System.Diagnostics.DebuggerStepThroughAttribute()> _
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.8.4084.0")> _
     <System.SerializableAttribute()> _
-    <System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
     <Global.Microsoft.VisualBasic.ComClass(SettlementType.ClassId, SettlementType.InterfaceId, SettlementType.EventsId)> _
     Public Class SettlementType
         Public Const ClassId As String = "fb7a8fcb-e66e-4945-ab21-9c5c861f5726"
@@ -444,7 +440,6 @@ Namespace net.draneza.epos
     <System.Diagnostics.DebuggerStepThroughAttribute()> _
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.8.4084.0")> _
     <System.SerializableAttribute()> _
-    <System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
     <Global.Microsoft.VisualBasic.ComClass(Product.ClassId, Product.InterfaceId, Product.EventsId)> _
     Public Class Product
         Public Const ClassId As String = "263559c5-7ae6-440c-ac7e-fe9fe4c03b4c"
@@ -481,7 +476,6 @@ Namespace net.draneza.epos
     <System.Diagnostics.DebuggerStepThroughAttribute()> _
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.8.4084.0")> _
     <System.SerializableAttribute()> _
-    <System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
     <Global.Microsoft.VisualBasic.ComClass(Recipe.ClassId, Recipe.InterfaceId, Recipe.EventsId)> _
     Public Class Recipe
         Public Const ClassId As String = "d7bdd086-e4b5-44b8-aeaa-537632512f68"
@@ -518,7 +512,6 @@ Namespace net.draneza.epos
     <System.Diagnostics.DebuggerStepThroughAttribute()> _
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.8.4084.0")> _
     <System.SerializableAttribute()> _
-    <System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
     <Global.Microsoft.VisualBasic.ComClass(Menu.ClassId, Menu.InterfaceId, Menu.EventsId)> _
     Public Class Menu
         Public Const ClassId As String = "451f3aeb-5827-4190-9efb-a0d0c9ad9744"
@@ -555,7 +548,6 @@ Namespace net.draneza.epos
     <System.Diagnostics.DebuggerStepThroughAttribute()> _
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.8.4084.0")> _
     <System.SerializableAttribute()> _
-    <System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
     <Global.Microsoft.VisualBasic.ComClass(BillingStatusItem.ClassId, BillingStatusItem.InterfaceId, BillingStatusItem.EventsId)> _
     Public Class BillingStatusItem
         ''' <summary>

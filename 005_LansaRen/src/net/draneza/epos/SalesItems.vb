@@ -1,6 +1,5 @@
 Namespace net.draneza.epos
-    <Global.System.Runtime.InteropServices.ClassInterfaceAttribute(Global.System.Runtime.InteropServices.ClassInterfaceType.None), _
-     Global.Microsoft.VisualBasic.ComClass("d5c988de-49d9-44c8-9a61-d14c813f5f7f", "f6b50bb0-d3c0-42fb-8da0-3be322ab60c4", "580572b1-91d6-4dc7-8e3c-4db54f203e40")> _
+    <Global.Microsoft.VisualBasic.ComClass("d5c988de-49d9-44c8-9a61-d14c813f5f7f", "f6b50bb0-d3c0-42fb-8da0-3be322ab60c4", "580572b1-91d6-4dc7-8e3c-4db54f203e40")> _
     Public Class SalesItems
         Inherits System.Collections.Specialized.NameObjectCollectionBase
         Public Const ClassId As String = "d5c988de-49d9-44c8-9a61-d14c813f5f7f"

@@ -1,0 +1,39 @@
+// STAND-IN, not a real service: a small self-hosting program that serves the SOAP stand-ins
+// (the POS vendor's web service 1.0, VendorEPOSWS.asmx) on Mono's System.Web (ASMX), with
+// HttpListener on 127.0.0.1 and System.Web.Hosting.ApplicationHost.
+// Usage: SoapHost.exe PORT POSDATA.xml
+using System;
+using System.IO;
+using System.Threading;
+using System.Web.Hosting;
+
+namespace SoapHost
+{
+    static class Program
+    {
+        static void Main(string[] args)
+        {
+            if (args.Length < 2)
+            {
+                Console.WriteLine("Usage: SoapHost.exe PORT POSDATA.xml");
+                Environment.Exit(2);
+            }
+            string physicalDir = AppDomain.CurrentDomain.BaseDirectory;
+            // The ASP.NET application domain loads its assemblies from the site's bin folder.
+            string bin = Path.Combine(physicalDir, "bin");
+            Directory.CreateDirectory(bin);
+            foreach (string file in Directory.GetFiles(physicalDir))
+            {
+                string copy = Path.Combine(bin, Path.GetFileName(file));
+                // Only a newer build is copied: a copy would restart the application of a running host.
+                if ((file.EndsWith(".dll") || file.EndsWith(".exe")) && (!File.Exists(copy) || File.GetLastWriteTimeUtc(copy) < File.GetLastWriteTimeUtc(file)))
+                    File.Copy(file, copy, true);
+            }
+            var host = (ListenerHost)ApplicationHost.CreateApplicationHost(typeof(ListenerHost), "/", physicalDir);
+            host.SetData(PosStore.DataFileKey, Path.GetFullPath(args[1]));
+            string prefix = host.Start(int.Parse(args[0]), physicalDir);
+            Console.WriteLine("Serving " + prefix + "VendorEPOSWS.asmx");
+            Thread.Sleep(Timeout.Infinite);
+        }
+    }
+}

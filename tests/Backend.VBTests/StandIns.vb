@@ -1,0 +1,50 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+
+''' <summary>
+''' Starts the stand-ins that the tests need, once per test run, and stops them at the end.
+''' </summary>
+Friend Module StandIns
+
+    Private mstrSoapUrl As String
+
+    Friend Function RepositoryRoot() As String
+        Dim strDir = AppDomain.CurrentDomain.BaseDirectory
+        Do Until File.Exists(Path.Combine(strDir, "Backend.slnx"))
+            strDir = Path.GetDirectoryName(strDir.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        Return strDir
+    End Function
+
+    Friend Function FreePort() As Integer
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        FreePort = CType(listener.LocalEndpoint, IPEndPoint).Port
+        listener.Stop()
+    End Function
+
+    ''' <summary>
+    ''' The POS vendor web service stand-in's URL, over stubs/SoapHost/posdata.xml.
+    ''' </summary>
+    Friend Function PosServiceUrl() As String
+        SyncLock GetType(StandIns)
+            If mstrSoapUrl Is Nothing Then
+                Dim strHostDir = Path.Combine(RepositoryRoot(), "stubs", "SoapHost")
+                Dim strExe = Directory.GetFiles(Path.Combine(strHostDir, "bin"), "SoapHost.exe", SearchOption.AllDirectories)(0)
+                Dim intPort = FreePort()
+                Dim info As New ProcessStartInfo("mono", """" & strExe & """ " & intPort & " """ & Path.Combine(strHostDir, "posdata.xml") & """") With {
+                    .UseShellExecute = False, .RedirectStandardOutput = True}
+                Dim objProcess = Process.Start(info)
+                AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() objProcess.Kill()
+                AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() objProcess.Kill()
+                Dim strLine = objProcess.StandardOutput.ReadLine()
+                If strLine Is Nothing OrElse Not strLine.StartsWith("Serving ") Then Throw New InvalidOperationException("SoapHost did not start: " & strLine)
+                mstrSoapUrl = "http://127.0.0.1:" & intPort & "/VendorEPOSWS.asmx"
+            End If
+            Return mstrSoapUrl
+        End SyncLock
+    End Function
+
+End Module
