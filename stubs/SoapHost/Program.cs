@@ -1,7 +1,8 @@
 // STAND-IN, not a real service: a small self-hosting program that serves the SOAP stand-ins
-// (the POS vendor's web service 1.0, VendorEPOSWS.asmx) on Mono's System.Web (ASMX), with
+// (the POS vendor's web service 1.0, VendorEPOSWS.asmx, and the Fidelio cruise PMS web
+// service, FidelioSPMSWS.asmx) on Mono's System.Web (ASMX), with
 // HttpListener on 127.0.0.1 and System.Web.Hosting.ApplicationHost.
-// Usage: SoapHost.exe PORT POSDATA.xml
+// Usage: SoapHost.exe PORT POSDATA.xml FIDELIODATA.xml
 using System;
 using System.IO;
 using System.Threading;
@@ -13,9 +14,9 @@ namespace SoapHost
     {
         static void Main(string[] args)
         {
-            if (args.Length < 2)
+            if (args.Length < 3)
             {
-                Console.WriteLine("Usage: SoapHost.exe PORT POSDATA.xml");
+                Console.WriteLine("Usage: SoapHost.exe PORT POSDATA.xml FIDELIODATA.xml");
                 Environment.Exit(2);
             }
             string physicalDir = AppDomain.CurrentDomain.BaseDirectory;
@@ -27,12 +28,16 @@ namespace SoapHost
                 string copy = Path.Combine(bin, Path.GetFileName(file));
                 // Only a newer build is copied: a copy would restart the application of a running host.
                 if ((file.EndsWith(".dll") || file.EndsWith(".exe")) && (!File.Exists(copy) || File.GetLastWriteTimeUtc(copy) < File.GetLastWriteTimeUtc(file)))
-                    File.Copy(file, copy, true);
+                {
+                    try { File.Copy(file, copy, true); }
+                    catch (IOException) { } // another host started from this folder is copying it
+                }
             }
             var host = (ListenerHost)ApplicationHost.CreateApplicationHost(typeof(ListenerHost), "/", physicalDir);
             host.SetData(PosStore.DataFileKey, Path.GetFullPath(args[1]));
+            host.SetData(FidelioStore.DataFileKey, Path.GetFullPath(args[2]));
             string prefix = host.Start(int.Parse(args[0]), physicalDir);
-            Console.WriteLine("Serving " + prefix + "VendorEPOSWS.asmx");
+            Console.WriteLine("Serving " + prefix + "VendorEPOSWS.asmx and " + prefix + "FidelioSPMSWS.asmx");
             Thread.Sleep(Timeout.Infinite);
         }
     }

@@ -6,7 +6,7 @@ namespace GartaRel
     [ComVisible(true)]
     [Guid("309383e2-9289-4dc7-a270-84100ea45680")]
     [ClassInterface(ClassInterfaceType.None)]
-    public class DinerSpecialCode
+    public class DinerSpecialCode : _DinerSpecialCode
     {
         public string DinerSpecialCodeID { get; set; }
         public string Notes { get; set; }

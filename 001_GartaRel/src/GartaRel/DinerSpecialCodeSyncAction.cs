@@ -7,7 +7,7 @@ namespace GartaRel
     /// The DinerSpecialCodeSyncAction class allows the Draneza system to tell GartaRel which diner special code data to update in the Draneza cache database
     /// </summary>
     [ClassInterface(ClassInterfaceType.None), Guid("5d245e4d-7775-4ffd-bc72-c6c9bc1f7019"), ComVisible(true)]
-    public class DinerSpecialCodeSyncAction
+    public class DinerSpecialCodeSyncAction : _DinerSpecialCodeSyncAction
     {
         /// <summary>
         /// The PMSBoardCardID or other system identifying information to be updated in the cache database

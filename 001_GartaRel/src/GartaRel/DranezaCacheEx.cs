@@ -5,7 +5,6 @@ using System.Data;
 using System.Data.SqlClient;
 using System.Linq;
 using GartaRel.Enums;
-using GartaRel.DataModels;
 using GartaRel.Repositories;
 
 namespace GartaRel

@@ -107,9 +107,8 @@ namespace GartaRel
             try
             {
                 _webService.Url = _configurations.URL;
-                // Logout passes the literal text "SessionID" rather than _sessionID, and any
-                // failure is ignored.
-                _webService.FidelioSPMSWSXML("Logout", "SessionID", null);
+                // Any failure is ignored.
+                _webService.FidelioSPMSWSXML("Logout", _sessionID, null);
                 _sessionID = "";
             }
             catch (Exception)
@@ -153,9 +152,9 @@ namespace GartaRel
             return listCruiseData;
         }
 
-        public override List<PMSGuestSpecialRequest> LoadSupportedGuestSpecialRequests()
+        public override List<GuestSpecialRequest> LoadSupportedGuestSpecialRequests()
         {
-            List<PMSGuestSpecialRequest> objSpecialRequests = new List<PMSGuestSpecialRequest>();
+            List<GuestSpecialRequest> objSpecialRequests = new List<GuestSpecialRequest>();
             List<SimpleMapping> specialRequestMappings = GetSpecialRequestMappings();
             string[] specialRequestCodes = GetSupportedPMSSpecialRequestCodes(specialRequestMappings);
 
@@ -186,7 +185,7 @@ namespace GartaRel
                         // code has no mapping, FirstOrDefault returns null and reading it throws.
                         string DranezaCode = specialRequestMappings.Where(p => p.PMSCode == pmsCode).FirstOrDefault().DranezaCode;
 
-                        PMSGuestSpecialRequest specialRequest = new PMSGuestSpecialRequest();
+                        GuestSpecialRequest specialRequest = new GuestSpecialRequest();
                         // ACCID comes back as a decimal, so it is converted to text for the
                         // booking ID.
                         decimal bookingID = dataTable.Rows[rowLoopCounter].Field<decimal>("ACCID");

@@ -7,7 +7,7 @@ namespace GartaRel
     [ComVisible(true)]
     [Guid("ad0f635f-bf58-4486-833a-9fb7d7c9d2e4")]
     [ClassInterface(ClassInterfaceType.None)]
-    public class GuestSpecialRequest
+    public class GuestSpecialRequest : _GuestSpecialRequest
     {
         public string PMSGuestBookingID { get; set; }
         public string RoomNum { get; set; }

@@ -1,8 +1,6 @@
 using GartaRel.Enums;
 using GartaRel.FidelioCruiseWS;
 using GartaRel.Repositories;
-using Draneza.Functionality.Logging;
-using Draneza.GuestProfile;
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -85,6 +83,6 @@ namespace GartaRel
         SearchSettings SearchSettings { get; set; }
         DataSourceModeType DataSourceMode { get; }
         List<CruiseData> LoadCruiseItinerary(DateTime CruiseStart, DateTime CruiseStartEnd);
-        List<PMSGuestSpecialRequest> LoadSupportedGuestSpecialRequests();
+        List<GuestSpecialRequest> LoadSupportedGuestSpecialRequests();
     }
 }

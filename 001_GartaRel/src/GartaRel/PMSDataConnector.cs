@@ -27,7 +27,7 @@ namespace GartaRel
 
         public abstract void Initialise(string configurationStr, string ClientVersionNo);
         public abstract List<CruiseData> LoadCruiseItinerary(DateTime CruiseStart, DateTime CruiseStartEnd);
-        public abstract List<PMSGuestSpecialRequest> LoadSupportedGuestSpecialRequests();
+        public abstract List<GuestSpecialRequest> LoadSupportedGuestSpecialRequests();
 
         internal string GetInitials(string foreName)
         {

@@ -1,4 +1,3 @@
-using Draneza.GuestProfile;
 using System.Collections.Generic;
 
 namespace GartaRel.Repositories
