@@ -20,19 +20,6 @@ namespace SoapHost
                 Environment.Exit(2);
             }
             string physicalDir = AppDomain.CurrentDomain.BaseDirectory;
-            // The ASP.NET application domain loads its assemblies from the site's bin folder.
-            string bin = Path.Combine(physicalDir, "bin");
-            Directory.CreateDirectory(bin);
-            foreach (string file in Directory.GetFiles(physicalDir))
-            {
-                string copy = Path.Combine(bin, Path.GetFileName(file));
-                // Only a newer build is copied: a copy would restart the application of a running host.
-                if ((file.EndsWith(".dll") || file.EndsWith(".exe")) && (!File.Exists(copy) || File.GetLastWriteTimeUtc(copy) < File.GetLastWriteTimeUtc(file)))
-                {
-                    try { File.Copy(file, copy, true); }
-                    catch (IOException) { } // another host started from this folder is copying it
-                }
-            }
             var host = (ListenerHost)ApplicationHost.CreateApplicationHost(typeof(ListenerHost), "/", physicalDir);
             host.SetData(PosStore.DataFileKey, Path.GetFullPath(args[1]));
             host.SetData(FidelioStore.DataFileKey, Path.GetFullPath(args[2]));

@@ -34,7 +34,7 @@ Friend Module StandIns
                 Dim strHostDir = Path.Combine(RepositoryRoot(), "stubs", "SoapHost")
                 Dim strExe = Directory.GetFiles(Path.Combine(strHostDir, "bin"), "SoapHost.exe", SearchOption.AllDirectories)(0)
                 Dim intPort = FreePort()
-                Dim info As New ProcessStartInfo("mono", """" & strExe & """ " & intPort & " """ & Path.Combine(strHostDir, "posdata.xml") & """") With {
+                Dim info As New ProcessStartInfo("mono", """" & strExe & """ " & intPort & " """ & Path.Combine(strHostDir, "posdata.xml") & """ """ & Path.Combine(strHostDir, "fideliodata.xml") & """") With {
                     .UseShellExecute = False, .RedirectStandardOutput = True}
                 Dim objProcess = Process.Start(info)
                 AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() objProcess.Kill()
