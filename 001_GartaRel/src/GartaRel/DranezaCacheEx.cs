@@ -622,7 +622,7 @@ namespace GartaRel
                             break;
 
                         case "@siteloyaltyidentifier":
-                            prm.Value = GetNullableStringParameterValue(guestItem.VIPStatus);
+                            prm.Value = GetNullableStringParameterValue(guestItem.SiteLoyaltyIdentifier);
                             break;
 
                         case "@brandloyaltyidentifier":
