@@ -14,7 +14,8 @@ Module Program
         Inherits PELLELIAParameterItems
     End Class
 
-    Sub Main()
+    ' Usage: SolveVexExample.exe [CONNECTIONSTRING ...]: the version check runs against each database given.
+    Sub Main(ByVal args As String())
         Try
             Try
                 Throw New System.IO.FileNotFoundException("settings.ini was not found")
@@ -34,6 +35,15 @@ Module Program
         items.Remove("KEY1")
         For Each item As Parameter In items
             Console.WriteLine(item.Key & " = " & item.Value)
+        Next
+
+        For Each strConnection As String In args
+            Try
+                Call New VersionChecker(strConnection).CheckVersionIsCompatible()
+                Console.WriteLine("Version check at " & strConnection & ": compatible")
+            Catch ex As VersionNotCompatibleException
+                Console.WriteLine("Version check at " & strConnection & ": " & ex.Message)
+            End Try
         Next
     End Sub
 

@@ -45,6 +45,19 @@ namespace Backend.Tests
             return process;
         }
 
+        /// <summary>
+        /// A new Draneza database stand-in over the data file, or the shipped one; answers its
+        /// connection string.
+        /// </summary>
+        public static string StartDatabase(string dataFile = null, string options = "")
+        {
+            string dbDir = Path.Combine(RepositoryRoot(), "stubs", "DranezaDb");
+            string exe = Directory.GetFiles(Path.Combine(dbDir, "bin"), "DranezaDb.exe", SearchOption.AllDirectories)[0];
+            int port = FreePort();
+            StartMono(exe, port + " \"" + (dataFile ?? Path.Combine(dbDir, "dranezadb.xml")) + "\" " + options, "Listening ");
+            return "Data Source=127.0.0.1," + port + ";Initial Catalog=Draneza;User ID=draneza;Password=test;Encrypt=false;Pooling=false";
+        }
+
         /// <summary>The base URL of the SOAP stand-ins, over the data files in stubs/SoapHost.</summary>
         public static string SoapBaseUrl()
         {

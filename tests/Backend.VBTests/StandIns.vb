@@ -26,6 +26,21 @@ Friend Module StandIns
     End Function
 
     ''' <summary>
+    ''' A new Draneza database stand-in over the data file; answers its connection string.
+    ''' </summary>
+    Friend Function StartDatabase(ByVal strDataFile As String) As String
+        Dim strExe = Directory.GetFiles(Path.Combine(RepositoryRoot(), "stubs", "DranezaDb", "bin"), "DranezaDb.exe", SearchOption.AllDirectories)(0)
+        Dim intPort = FreePort()
+        Dim objProcess = Process.Start(New ProcessStartInfo("mono", """" & strExe & """ " & intPort & " """ & strDataFile & """") With {
+            .UseShellExecute = False, .RedirectStandardOutput = True})
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() objProcess.Kill()
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() objProcess.Kill()
+        Dim strLine = objProcess.StandardOutput.ReadLine()
+        If strLine Is Nothing OrElse Not strLine.StartsWith("Listening ") Then Throw New InvalidOperationException("DranezaDb did not start: " & strLine)
+        Return "Data Source=127.0.0.1," & intPort & ";User ID=draneza;Password=test;Encrypt=false;Pooling=false"
+    End Function
+
+    ''' <summary>
     ''' The POS vendor web service stand-in's URL, over stubs/SoapHost/posdata.xml.
     ''' </summary>
     Friend Function PosServiceUrl() As String
