@@ -19,7 +19,14 @@ namespace SoapHost
                 Console.WriteLine("Usage: SoapHost.exe PORT POSDATA.xml FIDELIODATA.xml");
                 Environment.Exit(2);
             }
-            string physicalDir = AppDomain.CurrentDomain.BaseDirectory;
+            // The site is a copy of this program's files in a folder of its own (assemblies in its
+            // bin folder, where the ASP.NET application domain loads them), so that a new build
+            // here does not restart the running application.
+            string programDir = AppDomain.CurrentDomain.BaseDirectory;
+            string physicalDir = Path.Combine(Path.GetTempPath(), "soaphost-" + System.Diagnostics.Process.GetCurrentProcess().Id);
+            Directory.CreateDirectory(Path.Combine(physicalDir, "bin"));
+            foreach (string file in Directory.GetFiles(programDir))
+                File.Copy(file, Path.Combine(physicalDir, file.EndsWith(".asmx") ? "" : "bin", Path.GetFileName(file)), true);
             var host = (ListenerHost)ApplicationHost.CreateApplicationHost(typeof(ListenerHost), "/", physicalDir);
             host.SetData(PosStore.DataFileKey, Path.GetFullPath(args[1]));
             host.SetData(FidelioStore.DataFileKey, Path.GetFullPath(args[2]));
