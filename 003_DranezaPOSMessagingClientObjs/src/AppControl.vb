@@ -68,7 +68,7 @@ Public Class AppControl
 
     Public ReadOnly Property LogMode() As POSMessagingClientManager.LogMode
         Get
-            Return CType(CInt(Setting("LogMode", CStr(CInt(POSMessagingClientManager.LogMode.lmLogErrors)))), POSMessagingClientManager.LogMode)
+            Return CType(CInt(Setting("LogMode", "0")), POSMessagingClientManager.LogMode) ' lmLogErrors by default
         End Get
     End Property
 

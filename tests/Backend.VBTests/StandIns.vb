@@ -26,17 +26,24 @@ Friend Module StandIns
     End Function
 
     ''' <summary>
-    ''' A new Draneza database stand-in over the data file; answers its connection string.
+    ''' Starts the stand-in program of stubs/FOLDER under Mono and waits for its first line.
     ''' </summary>
-    Friend Function StartDatabase(ByVal strDataFile As String) As String
-        Dim strExe = Directory.GetFiles(Path.Combine(RepositoryRoot(), "stubs", "DranezaDb", "bin"), "DranezaDb.exe", SearchOption.AllDirectories)(0)
-        Dim intPort = FreePort()
-        Dim objProcess = Process.Start(New ProcessStartInfo("mono", """" & strExe & """ " & intPort & " """ & strDataFile & """") With {
+    Private Sub StartStandIn(ByVal strFolder As String, ByVal strArguments As String, ByVal strReadyPrefix As String)
+        Dim strExe = Directory.GetFiles(Path.Combine(RepositoryRoot(), "stubs", strFolder, "bin"), strFolder & ".exe", SearchOption.AllDirectories)(0)
+        Dim objProcess = Process.Start(New ProcessStartInfo("mono", """" & strExe & """ " & strArguments) With {
             .UseShellExecute = False, .RedirectStandardOutput = True})
         AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() objProcess.Kill()
         AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() objProcess.Kill()
         Dim strLine = objProcess.StandardOutput.ReadLine()
-        If strLine Is Nothing OrElse Not strLine.StartsWith("Listening ") Then Throw New InvalidOperationException("DranezaDb did not start: " & strLine)
+        If strLine Is Nothing OrElse Not strLine.StartsWith(strReadyPrefix) Then Throw New InvalidOperationException(strFolder & " did not start: " & strLine)
+    End Sub
+
+    ''' <summary>
+    ''' A new Draneza database stand-in over the data file; answers its connection string.
+    ''' </summary>
+    Friend Function StartDatabase(ByVal strDataFile As String) As String
+        Dim intPort = FreePort()
+        StartStandIn("DranezaDb", intPort & " """ & strDataFile & """", "Listening ")
         Return "Data Source=127.0.0.1," & intPort & ";User ID=draneza;Password=test;Encrypt=false;Pooling=false"
     End Function
 
@@ -47,15 +54,8 @@ Friend Module StandIns
         SyncLock GetType(StandIns)
             If mstrSoapUrl Is Nothing Then
                 Dim strHostDir = Path.Combine(RepositoryRoot(), "stubs", "SoapHost")
-                Dim strExe = Directory.GetFiles(Path.Combine(strHostDir, "bin"), "SoapHost.exe", SearchOption.AllDirectories)(0)
                 Dim intPort = FreePort()
-                Dim info As New ProcessStartInfo("mono", """" & strExe & """ " & intPort & " """ & Path.Combine(strHostDir, "posdata.xml") & """ """ & Path.Combine(strHostDir, "fideliodata.xml") & """") With {
-                    .UseShellExecute = False, .RedirectStandardOutput = True}
-                Dim objProcess = Process.Start(info)
-                AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() objProcess.Kill()
-                AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() objProcess.Kill()
-                Dim strLine = objProcess.StandardOutput.ReadLine()
-                If strLine Is Nothing OrElse Not strLine.StartsWith("Serving ") Then Throw New InvalidOperationException("SoapHost did not start: " & strLine)
+                StartStandIn("SoapHost", intPort & " """ & Path.Combine(strHostDir, "posdata.xml") & """ """ & Path.Combine(strHostDir, "fideliodata.xml") & """", "Serving ")
                 mstrSoapUrl = "http://127.0.0.1:" & intPort & "/VendorEPOSWS.asmx"
             End If
             Return mstrSoapUrl
