@@ -144,14 +144,12 @@ Public Class LansaRenTests
 
         Dim grouped = connector.GetBillTransactions(Nothing, New String() {"100", "101"}, 30)
         Assert.Equal(2, grouped.Count)
-        Assert.Equal(2, grouped.Item("100").SalesItems.Count)
-        Assert.Equal(3, grouped.Item("100").Settlements.Count)
-        Assert.Equal(1, grouped.Item("101").SalesItems.Count)
         Dim ids As New List(Of String)
-        For Each billTransaction As BillTransaction In grouped
-            ids.Add(billTransaction.BillingID)
+        ' Read through the class interface that ComClass makes, as a COM host does.
+        For Each billTransaction As BillTransaction._BillTransaction In grouped
+            ids.Add(billTransaction.BillingID & ":" & billTransaction.SalesItems.Count & "/" & billTransaction.Settlements.Count)
         Next
-        Assert.Equal({"100", "101"}, ids)
+        Assert.Equal({"100:2/3", "101:1/0"}, ids)
 
         Assert.Throws(Of SoapException)(Function() connector.GetBillDetails(Spa, "100"))
         Assert.Throws(Of SoapException)(Function() connector.GetServers(New POSLocator With {.RestaurantQualifier = "X", .RestaurantIdentifier = "Y"}))

@@ -25,6 +25,8 @@ namespace GartaRel
         private PMSDataConnector _connector;
         private string _connectionStr;
         private DataOptions _dataOptions = DataOptions.NonSelected;
+        // The PMS connector keeps the search it runs, so live searches go through it one at a time.
+        private readonly object _searchLock = new object();
 
         public event GuestSearchEventHandler GuestSearchAsyncCompleted;
         public event GuestSearchFailureEventHandler GuestSearchAsyncError;
@@ -83,7 +85,9 @@ namespace GartaRel
                 return new ArrayList(new DranezaCacheEx(_connectionStr, this, _dataOptions).GuestSearch(searchSettings));
             }
 
-            List<PMSGuest> pmsGuests = Connector.Search(searchSettings);
+            List<PMSGuest> pmsGuests;
+            lock (_searchLock)
+                pmsGuests = Connector.Search(searchSettings);
             if (searchSettings.SearchOptions.HasFlag(SearchOptions.avpmsgiSaveToCache))
             {
                 new DranezaCacheEx(_connectionStr, this, _dataOptions).SaveGuestsToCache(pmsGuests, searchSettings);
