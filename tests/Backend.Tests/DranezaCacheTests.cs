@@ -92,6 +92,11 @@ namespace Backend.Tests
             var ex = Assert.Throws<ApplicationException>(() => Search(connector, SearchType.RoomNumber, "7101", SearchOptions.avpmsgiLoadFromCache));
             Assert.StartsWith("Error occurred whilst searching for an InHouse guest in Draneza.", ex.Message);
             Assert.ThrowsAny<System.Data.SqlClient.SqlException>(() => connector.SyncGuestSpecialRequests(new ArrayList(), "SITE1", "tester"));
+            Assert.ThrowsAny<System.Data.SqlClient.SqlException>(() => Search(connector, SearchType.RoomNumber, "7101", SearchOptions.avpmsgiSaveToCache));
+
+            // The guest details save, but the resident's missing embarkation date is out of the database's range.
+            var noArrival = NewConnector(StandIns.StartDatabase());
+            Assert.Throws<System.Data.SqlTypes.SqlTypeException>(() => Search(noArrival, SearchType.PMSBoardCardID, "BC1004", SearchOptions.avpmsgiSaveToCache));
         }
     }
 }

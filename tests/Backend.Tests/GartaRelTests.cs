@@ -45,6 +45,10 @@ namespace Backend.Tests
             Assert.Equal(DataSourceModeType.Realtime, connector.DataSourceMode);
             connector.OpenPMSConnection();
             connector.ClosePMSConnection();
+
+            // A value holding the line-break marker text comes back as it was encrypted.
+            var marked = NewConnector(Config().Replace("GOLD=VIP1", "GOLD=DRANEZA"));
+            Assert.Equal("DRANEZA", Guests(marked.GuestSearch(Settings(SearchType.PMSBoardCardID, "BC1001")))[0].PMSVIPStatus);
         }
 
         [Fact]
@@ -102,6 +106,8 @@ namespace Backend.Tests
             Assert.False(lena.CheckedIn);
             Assert.Equal(0, lena.PMSBookingStatusID);
             Assert.Equal(ResidentType.CrewMember, Guests(connector.GuestSearch(Settings(SearchType.PMSBookingID, "2001")))[0].ResidentTypeID);
+            var omar = Guests(connector.GuestSearch(Settings(SearchType.PMSBoardCardID, "BC1004")))[0]; // no phone, e-mail or loyalty card
+            Assert.Equal(((string)null, (string)null, ""), (omar.Telephone, omar.EMail, omar.SiteLoyaltyIdentifier));
 
             var mapped = NewConnector(Config(extra: "").Replace("<Mapping>4=Passenger</Mapping>", "<Mapping>1=Passenger</Mapping>"));
             Assert.Equal(ResidentType.Passenger, Guests(mapped.GuestSearch(Settings(SearchType.PMSBoardCardID, "BC1001")))[0].ResidentTypeID);

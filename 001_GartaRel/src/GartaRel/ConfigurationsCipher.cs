@@ -28,7 +28,7 @@ namespace GartaRel
             UtilityObjs myutils = new UtilityObjs();
             // The marker is turned back into line breaks before decrypting, which reverses the
             // swap that Encrypt made.
-            return myutils.Decrypt(value, configurationsKey).Replace(newLinereplacementStr, newLineStr); ;
+            return myutils.Decrypt(value.Replace(newLinereplacementStr, newLineStr), configurationsKey);
         }
     }
 }

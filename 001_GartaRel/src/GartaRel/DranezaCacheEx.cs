@@ -486,7 +486,7 @@ namespace GartaRel
             }
             catch (Exception)
             {
-                return;
+                throw;
             }
             finally
             {
@@ -657,7 +657,7 @@ namespace GartaRel
             }
             catch (Exception)
             {
-                return;
+                throw;
             }
             finally            
             {

@@ -470,9 +470,9 @@ namespace GartaRel
 
         private string FormatValue(string value)
         {
-            // Throws on a null value. A single character is treated as a placeholder and becomes
-            // empty.
-            if (value.Length == 1)
+            // A null value is returned as it is. A single character is treated as a placeholder
+            // and becomes empty.
+            if (value?.Length == 1)
             {
                 return "";
             }
@@ -498,9 +498,9 @@ namespace GartaRel
                 mappingType = mappingType.ToLower();
                 foreach (string mapping in _configurations.DranezaResidentTypeMappings)
                 {
-                    // Contains matches anywhere in the entry, so "2=" also matches an entry such
-                    // as "12=Guest"; the first match wins.
-                    if (mapping.ToLower().Contains(mappingType))
+                    // The entry must start with the key, so "2=" does not match an entry such as
+                    // "12=Guest"; the first match wins.
+                    if (mapping.ToLower().StartsWith(mappingType))
                     {
                         // The separator is used as a regex pattern, so characters that regex
                         // treats as special change what gets removed.
@@ -546,7 +546,7 @@ namespace GartaRel
             string fieldValue = "";
 
             // The field name is matched to a GuestInfo property by exact, case-sensitive name. An
-            // empty name gives "", and a null property value throws.
+            // empty name or a null property value gives "".
             if (!string.IsNullOrEmpty(fieldName))
             {
                 var oType = typeof(FidelioCruiseWS.GuestInfo);
@@ -555,7 +555,7 @@ namespace GartaRel
                 {
                     throw new ApplicationException("The configured property: " + fieldName + " cannot be found in the data returned by Fidelio. Please note that this configuration iten is case sensitive.");
                 }
-                fieldValue = pInfo.GetValue(oGuest, null).ToString();
+                fieldValue = Convert.ToString(pInfo.GetValue(oGuest, null));
             }
 
             return fieldValue;

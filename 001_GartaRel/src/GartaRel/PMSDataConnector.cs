@@ -44,7 +44,7 @@ namespace GartaRel
         {
             System.IO.MemoryStream myMemoryStream = new System.IO.MemoryStream(pictureBytes);
             System.IO.MemoryStream oMemoryStream = new System.IO.MemoryStream();
-            System.Drawing.Image oImage = System.Drawing.Image.FromStream(myMemoryStream);
+            using System.Drawing.Image oImage = System.Drawing.Image.FromStream(myMemoryStream);
             oImage.Save(oMemoryStream, System.Drawing.Imaging.ImageFormat.Jpeg);
             return oMemoryStream.ToArray();
         }
@@ -52,10 +52,9 @@ namespace GartaRel
         internal byte[] GetScaledJPG(byte[] pictureBytes, double maxLength = 60.0)
         {
             System.IO.MemoryStream myMemoryStream = new System.IO.MemoryStream(pictureBytes);
-            System.Drawing.Image oImage;
             System.IO.MemoryStream oMemoryStream = new System.IO.MemoryStream();
 
-            oImage = System.Drawing.Image.FromStream(myMemoryStream);
+            using System.Drawing.Image oImage = System.Drawing.Image.FromStream(myMemoryStream);
 
             double currentImageWidth = oImage.Width;
             double currentImageHeight = oImage.Height;
@@ -72,8 +71,8 @@ namespace GartaRel
             int newImageWidth = Convert.ToInt32(currentImageWidth * usedScaleFactor);
             int newImageHeight = Convert.ToInt32(currentImageHeight * usedScaleFactor);
 
-            var thumbnail = new System.Drawing.Bitmap(newImageWidth, newImageHeight);
-            var graph = System.Drawing.Graphics.FromImage(thumbnail);
+            using var thumbnail = new System.Drawing.Bitmap(newImageWidth, newImageHeight);
+            using var graph = System.Drawing.Graphics.FromImage(thumbnail);
             graph.DrawImage(oImage, 0, 0, newImageWidth, newImageHeight);
 
             oMemoryStream = new System.IO.MemoryStream();
