@@ -164,7 +164,13 @@ namespace BiDirectionalConnection
 			{
 				while(_queue.Count > 0)
 				{
-					HttpMessage request = (HttpMessage)_queue.Dequeue();
+					HttpMessage request;
+					// Another worker may take the last request between the count and the dequeue.
+					lock(_queue.SyncRoot)
+					{
+						if(_queue.Count == 0) break;
+						request = (HttpMessage)_queue.Dequeue();
+					}
 					HttpMessage response = DelegateRequest(this, request);
 					response.CorrelationID = request.CorrelationID;
 					lock(this)
@@ -265,7 +271,17 @@ namespace BiDirectionalConnection
 				catch(HttpMessageException error)
 				{
 					Continue = false;
-					error.Error.Send(_stream);
+					try
+					{
+						lock(this)
+						{
+							error.Error.Send(_stream);
+						}
+					}
+					catch(Exception sendError)
+					{
+						ReportError(sendError.Message, true);
+					}
 				}
 				catch(Exception error)
 				{
@@ -281,24 +297,16 @@ namespace BiDirectionalConnection
 		/// </summary>
 		/// <param name="request"></param>
 		/// <returns>A response which will be syncronously returned.</returns>
-		/// <remarks> The thread var is used to clean up the thread
-		/// when the call is done. The thread came from the synchronous caller and is local to this
-		/// call. If this is not done the thread hangs around waiting for the client to send something.
-		/// Actually, no clean up is done by this thread. Thats the exit done by the ThreadProc
+		/// <remarks> The thread started here stays to read the responses of later requests and to
+		/// send heartbeats. Dispose ends it, as it ends a thread started by StartThread.
 		/// </remarks>
 		public HttpMessage SendRequest(HttpMessage request)
 		{
-			bool localThread = false;
 			if(ThreadStarted == false)
 			{
 				StartThread();
-				localThread = true;
 			}
 			HttpMessage response = EndSendMessage(BeginSendMessage(request));
-			if(localThread == true)
-			{
-				Continue = false;
-			}
 			return(response);
 		}
         void ReportError(string Error, bool Recoverable)

@@ -44,6 +44,7 @@ namespace BiDirectionalConnection
 			}
 			catch(Exception error)
 			{
+				if (DelegateError == null) throw;
 				ReportError(error.Message, true);
 			}
 
@@ -179,6 +180,7 @@ namespace BiDirectionalConnection
 			while((line != null) && (line != string.Empty))
 			{
 				string [] headers = line.Split(new char[] {':'}, 2);
+				if (headers.Length < 2) ThrowBadRequest(mem);
 				string key = headers[0].Trim();
 				Headers[key] = headers[1].Trim();
 				line = sr.ReadLine();
@@ -221,11 +223,13 @@ namespace BiDirectionalConnection
 		{
 			get
 			{
-				return((long)Headers["Sequence-Num"]);
+				string num = (Headers["Sequence-Num"] as string);
+				if(num == null) return(0);
+				return(long.Parse(num));
 			}
 			set
 			{
-				Headers["Sequence-Num"] = value;
+				Headers["Sequence-Num"] = value.ToString();
 			}
 		}
 		public string CorrelationID
@@ -272,6 +276,7 @@ namespace BiDirectionalConnection
 				body = (new UTF8Encoding()).GetBytes(value);
 				if(body.Length == 0)
 				{
+					Headers.Remove("Content-Length");
 				}
 				else
 				{

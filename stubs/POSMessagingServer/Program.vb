@@ -48,7 +48,13 @@ Module Program
             If Not strType.StartsWith("APOSMT_") Then strType = "APOSMT_" & strType
             Dim objNotification As New DranezaPOSMessage(DranezaPOSMessageTypeEnum.APOSMT_UNKNOWN, File.ReadAllText(strFile))
             objNotification.Headers("Message-Type") = strType
-            Dim objReply As HttpMessage = objConnection.EndSendMessage(objConnection.BeginSendMessage(objNotification))
+            Dim objReply As HttpMessage
+            Try
+                objReply = objConnection.EndSendMessage(objConnection.BeginSendMessage(objNotification))
+            Catch ex As IOException
+                Console.WriteLine("Connection error (" & strClient & "): " & ex.Message)
+                Return
+            End Try
             Console.WriteLine("Sent " & Path.GetFileName(strFile) & " as " & strType & " to " & strClient & ", reply: " &
                               objReply.Status & " " & objReply.Reason & " " & CStr(objReply.Headers("Message-Type")) & " '" & objReply.Body & "'")
         Next

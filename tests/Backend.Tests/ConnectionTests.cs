@@ -1,4 +1,5 @@
 using System;
+using System.Linq;
 using System.Net;
 using System.Net.Sockets;
 using System.Text;
@@ -48,6 +49,15 @@ namespace Backend.Tests
             Assert.Equal("echo two", connection.EndSendMessage(second).Body);
             Assert.Equal("echo one", connection.EndSendMessage(first).Body);
             Assert.Equal("200", connection.SendRequest(Request("three")).Status);
+            connection.Dispose();
+            peer.Dispose();
+
+            // A connection that SendRequest started keeps reading for the requests after it.
+            (client, server) = SocketPair();
+            peer = new Connection(server, (conn, req) => new HttpMessage { Status = "200", Reason = req.Body }, null);
+            peer.StartThread();
+            connection = new Connection(client);
+            Assert.Equal(new[] { "a", "b", "c" }, new[] { "a", "b", "c" }.Select(body => connection.SendRequest(Request(body)).Reason));
             connection.Dispose();
             peer.Dispose();
         }
@@ -124,6 +134,7 @@ namespace Backend.Tests
 
             var sent = Request("caf\u00e9");
             sent.Headers["X-Custom"] = "a: b";
+            sent.SequenceNumber = 42;
             Assert.Equal(5, sent.ContentLength); // UTF-8 bytes, not characters
             sent.Send(writer);
             var received = new HttpMessage();
@@ -134,12 +145,14 @@ namespace Backend.Tests
             Assert.Equal("a: b", received.Headers["X-Custom"]);
             Assert.False(string.IsNullOrEmpty(received.CorrelationID));
             Assert.Equal("caf\u00e9", received.Body);
+            Assert.Equal(42, received.SequenceNumber);
 
             var noBody = new HttpMessage { Verb = "GET", RequestUri = "/" };
             noBody.Send(writer);
             var empty = new HttpMessage();
             empty.Receive(reader);
             Assert.Equal("", empty.Body);
+            Assert.Equal(0, empty.SequenceNumber);
 
             var bad = Encoding.UTF8.GetBytes("GET / HTTP/1.1\r\nContent-Length: -4\r\n\r\n");
             writer.Write(bad, 0, bad.Length);
@@ -152,6 +165,7 @@ namespace Backend.Tests
             error = Assert.Throws<HttpMessageException>(() => new HttpMessage().Receive(reader));
             Assert.Equal("Expecting data on the network that is not present.", error.Error.Reason);
             client.Close();
+            Assert.Throws<System.IO.IOException>(() => noBody.Send(writer)); // no error delegate to tell
             server.Close();
         }
     }
