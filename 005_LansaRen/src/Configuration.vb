@@ -91,9 +91,8 @@ Public Class Configuration
             ' is skipped below.
             strLines = Split(Value, vbNewLine)
             For i = 0 To strLines.Length - 1
-                ' Only the text between the first and second "=" is kept, so
-                ' "WebServices10URL=a=b" stores "a".
-                strVars = Split(strLines(i), "=")
+                ' The name ends at the first "=", so "WebServices10URL=a=b" stores "a=b".
+                strVars = Split(strLines(i), "=", 2)
                 Try
                     ' Lines without "=" throw on strVars(1), and repeated names throw in Add. Both
                     ' are skipped, so the first occurrence of a name wins.

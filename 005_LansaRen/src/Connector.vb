@@ -115,7 +115,8 @@ Public Class Connector
         Dim BillTransaction As BillTransaction
         Dim Transactions As Transactions = GetTransactions(POSLocator, BillingIDs, TimeOutSecs)
         Dim SalesItem As SalesItem
-        For Each SalesItem In Transactions.SalesItems
+        ' The service may leave out an empty list, as GetTransactions allows for.
+        For Each SalesItem In If(Transactions.SalesItems, New SalesItem() {})
             BillTransaction = BillTransactions.Item(SalesItem.BillingID)
             If BillTransaction Is Nothing Then
                 BillTransaction = New BillTransaction
@@ -125,7 +126,7 @@ Public Class Connector
             BillTransaction.SalesItems.Add(SalesItem)
         Next
         Dim Settlement As Settlement
-        For Each Settlement In Transactions.Settlements
+        For Each Settlement In If(Transactions.Settlements, New Settlement() {})
             BillTransaction = BillTransactions.Item(Settlement.BillingID)
             If BillTransaction Is Nothing Then
                 BillTransaction = New BillTransaction

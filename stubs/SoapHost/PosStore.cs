@@ -90,10 +90,13 @@ namespace SoapHost
             lock (sync)
             {
                 var bills = restaurant.Bills.Where(b => billingIDs != null && billingIDs.Contains(b.Details.BillingID)).ToList();
+                var salesItems = bills.SelectMany(b => b.SalesItems ?? new SalesItem[0]).ToArray();
+                var settlements = bills.SelectMany(b => b.Details.Settlements ?? new Settlement[0]).ToArray();
+                // An empty list is left out of the answer.
                 return new Transactions
                 {
-                    SalesItems = bills.SelectMany(b => b.SalesItems ?? new SalesItem[0]).ToArray(),
-                    Settlements = bills.SelectMany(b => b.Details.Settlements ?? new Settlement[0]).ToArray()
+                    SalesItems = salesItems.Length > 0 ? salesItems : null,
+                    Settlements = settlements.Length > 0 ? settlements : null
                 };
             }
         }

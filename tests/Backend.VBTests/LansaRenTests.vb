@@ -35,8 +35,8 @@ Public Class LansaRenTests
     <Fact>
     Public Sub ConfigurationTextRoundTripDefaultsAndTypedProperties()
         Dim config As New Configuration()
-        config.Init(Configuration.INTERFACE_NAME_WS_10, "WebServices10URL=http://pos/ws" & vbNewLine & "GetTxTimeOutSecs=45" & vbNewLine & "garbage" & vbNewLine & "GetTxTimeOutSecs=99" & vbNewLine)
-        Assert.Equal("http://pos/ws", config.WS10URL)
+        config.Init(Configuration.INTERFACE_NAME_WS_10, "WebServices10URL=http://pos/ws?site=1" & vbNewLine & "GetTxTimeOutSecs=45" & vbNewLine & "garbage" & vbNewLine & "GetTxTimeOutSecs=99" & vbNewLine)
+        Assert.Equal("http://pos/ws?site=1", config.WS10URL)
         Assert.Equal(45, config.GetTransactionsTimeOutSecs)
         Assert.Equal(20, config.DefaultTimeOutSecs)
         Assert.True(config.AssignServers)
@@ -51,7 +51,7 @@ Public Class LansaRenTests
         copy.Init(Configuration.INTERFACE_NAME_WS_10, config.Configuration)
         Assert.True(copy.POSNotifications)
         Assert.Equal(7, copy.DefaultTimeOutSecs)
-        Assert.Equal("http://pos/ws", copy.WS10URL)
+        Assert.Equal("http://pos/ws?site=1", copy.WS10URL)
     End Sub
 
     <Fact>
@@ -114,6 +114,7 @@ Public Class LansaRenTests
     Public Sub ConnectorCallsWithAndWithoutPOSLocator()
         Dim connector = NewConnector()
         Assert.Equal({"Alice", "Bruno"}, connector.GetServers(Nothing).Select(Function(s) s.Name))
+        Assert.Equal({"Alice", "Bruno"}, connector.GetServers(New POSLocator()).Select(Function(s) s.Name)) ' an unset locator is none
         Assert.Equal({"Chloe"}, connector.GetServers(Spa).Select(Function(s) s.Name))
         Assert.Equal(CashBackHandlingSchemeEnum.cbNoContraEntriesReturned, connector.GetCashBackHandlingScheme(Nothing))
         Assert.Equal(CashBackHandlingSchemeEnum.cbDefault, connector.GetCashBackHandlingScheme(Spa))
@@ -150,6 +151,8 @@ Public Class LansaRenTests
             ids.Add(billTransaction.BillingID & ":" & billTransaction.SalesItems.Count & "/" & billTransaction.Settlements.Count)
         Next
         Assert.Equal({"100:2/3", "101:1/0"}, ids)
+        Assert.Equal(1, connector.GetBillTransactions(Spa, New String() {"500"}, 30).Item("500").Settlements.Count) ' no sales items in the answer
+        Assert.Equal(1, connector.GetBillTransactions(Nothing, New String() {"101"}, 30).Item("101").SalesItems.Count) ' no settlements in the answer
 
         Assert.Throws(Of SoapException)(Function() connector.GetBillDetails(Spa, "100"))
         Assert.Throws(Of SoapException)(Function() connector.GetServers(New POSLocator With {.RestaurantQualifier = "X", .RestaurantIdentifier = "Y"}))
@@ -195,12 +198,17 @@ Public Class LansaRenTests
         Assert.Equal("10 (T4) (Terrace (A2))", tables(0).GetToUniqueStringFromID(tables, "T4"))
         Assert.Equal("", tables(0).GetToUniqueStringFromID(tables, "T0"))
 
+        request.ClearServers()
         request.AddServer("S1", "Alice")
         request.AddServer("S2", "Bruno")
         Assert.Equal({"S1", "S2"}, request.AssignedServers.Select(Function(s) s.ID))
+        request.ClearDiners()
         request.AddDiner("F1", "Window", 2, Nothing, "Ms Guest", True, "101", "Gold")
-        Assert.Equal("Ms Guest", request.Diners(0).Name)
+        request.AddDiner("F2", "", 0, New Object() {New Membership With {.SchemeName = "Club", .MemberNumber = "M7"}}, "Mr Guest", False, "101", "")
+        Assert.Equal({"Ms Guest", "Mr Guest"}, request.Diners.Select(Function(d) d.Name))
         Assert.True(request.Diners(0).Primary)
+        Assert.Equal("M7", request.Diners(1).MemberShips(0).MemberNumber)
+        Assert.False(New POSLocator With {.RestaurantIdentifier = "SPA"}.IsEmpty)
         request.SetDepositPaid("12.5")
         Assert.Equal(12.5D, request.DepositPaid)
     End Sub

@@ -41,7 +41,7 @@ Public Class OpenBillRequest
 #Region "re-keyed after wsdl regeneration"
 
     Public Sub ClearServers()
-        AssignedServers = New Server(0) {}
+        AssignedServers = New Server() {}
     End Sub
 
     Public Sub AddServer(ByVal strID As String, ByVal strName As String)
@@ -80,7 +80,7 @@ Public Class OpenBillRequest
     End Sub
 
     Public Sub ClearDiners()
-        Diners = New Diner(0) {}
+        Diners = New Diner() {}
     End Sub
 
     ''' <summary>
@@ -101,6 +101,10 @@ Public Class OpenBillRequest
         objNewDiner.Primary = blnPrimary
         objNewDiner.RoomNumber = strRoomNumber
         objNewDiner.VIPLevel = strVIPLevel
+        ' A COM client passes the memberships as an array of Membership objects, or Nothing.
+        If Not oMemberships Is Nothing Then
+            objNewDiner.MemberShips = Array.ConvertAll(CType(oMemberships, Object()), Function(objMembership) CType(objMembership, Membership))
+        End If
 
         If Diners Is Nothing Then
             ReDim Diners(0)

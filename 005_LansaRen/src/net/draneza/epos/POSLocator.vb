@@ -31,9 +31,9 @@ Public Class POSLocator
 
     Public ReadOnly Property IsEmpty() As Boolean
         Get
-            ' True only when both values are blank after trimming, so whitespace-only counts as
-            ' blank. And evaluates both sides.
-            If RestaurantIdentifier.Trim() = "" And RestaurantQualifier.Trim() = "" Then Return True
+            ' True only when both values are blank after trimming, so whitespace-only or Nothing
+            ' counts as blank. And evaluates both sides.
+            If Trim(RestaurantIdentifier) = "" And Trim(RestaurantQualifier) = "" Then Return True
             Return False
         End Get
     End Property
