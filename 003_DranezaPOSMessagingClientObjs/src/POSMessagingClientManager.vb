@@ -220,11 +220,15 @@ Public Class POSMessagingClientManager
 
                         mobjAppControl.LogMessage("Draneza POS Client Messaging Service", "Connecting to Server.", MessageType.mtDebug)
 
+                        ' The dropped connection and its socket, or a socket that failed to connect,
+                        ' are closed before they are replaced.
+                        If Not objConnection Is Nothing Then objConnection.Dispose()
+                        If Not objSocket Is Nothing Then objSocket.Close()
+
                         objSocket = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
 
-                        ' Only the first address from DNS is used, and the socket is IPv4, so the
-                        ' host must resolve to an IPv4 address first.
-                        Dim ipaHostIpAddress As IPAddress = Dns.GetHostEntry(mobjAppControl.RemoteHost).AddressList(0)
+                        ' The socket is IPv4, so the first IPv4 address from DNS is used.
+                        Dim ipaHostIpAddress As IPAddress = Array.Find(Dns.GetHostEntry(mobjAppControl.RemoteHost).AddressList, Function(ipa) ipa.AddressFamily = AddressFamily.InterNetwork)
                         Dim intPort As Integer = mobjAppControl.RemotePort
                         Dim ipepEndPoint As New IPEndPoint(ipaHostIpAddress, intPort)
 
