@@ -21,8 +21,8 @@ Public Class VersionChecker
     ''' </summary>
     Public Sub CheckVersionIsCompatible()
 
+        Dim objDatabaseConnection As New SqlConnection(mstrConnectionString)
         Try
-            Dim objDatabaseConnection As New SqlConnection(mstrConnectionString)
             Dim objCommand As New SqlCommand("IsVersionCompatible", objDatabaseConnection)
             Dim intVersionCompatible As Integer
             ' The name and version sent are those of the assembly that called this method, not
@@ -57,6 +57,9 @@ Public Class VersionChecker
         Catch ex As System.Exception
             Throw ex
 
+        Finally
+            ' The connection goes back to the pool when the call or a parameter read fails, too.
+            objDatabaseConnection.Close()
         End Try
     End Sub
 
