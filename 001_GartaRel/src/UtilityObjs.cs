@@ -8,28 +8,20 @@ public class UtilityObjs
 {
     public string Encrypt(string plainText, string saltValue)
     {
-        byte[] initVectorBytes = null;
-        initVectorBytes = Encoding.ASCII.GetBytes(initVector);
-        int passwordIterationsInt = default(int);
-        passwordIterationsInt = Convert.ToInt16(passwordIterations);
-        byte[] saltValueBytes = null;
-        saltValueBytes = Encoding.ASCII.GetBytes(saltValue);
-        byte[] plainTextBytes = null;
-        plainTextBytes = Encoding.UTF8.GetBytes(plainText);
+        byte[] initVectorBytes = Encoding.ASCII.GetBytes(initVector);
+        int passwordIterationsInt = Convert.ToInt16(passwordIterations);
+        byte[] saltValueBytes = Encoding.ASCII.GetBytes(saltValue);
+        byte[] plainTextBytes = Encoding.UTF8.GetBytes(plainText);
         System.Security.Cryptography.Rfc2898DeriveBytes password = new System.Security.Cryptography.Rfc2898DeriveBytes(passPhrase, saltValueBytes, passwordIterationsInt);
-        byte[] keyBytes = null;
-        keyBytes = password.GetBytes(keySize / 8);
+        byte[] keyBytes = password.GetBytes(keySize / 8);
         System.Security.Cryptography.RijndaelManaged symmetricKey = new System.Security.Cryptography.RijndaelManaged();
         symmetricKey.Mode = System.Security.Cryptography.CipherMode.CBC;
-        System.Security.Cryptography.ICryptoTransform encryptor = null;
-        encryptor = symmetricKey.CreateEncryptor(keyBytes, initVectorBytes);
-        MemoryStream memoryStream = null;
-        memoryStream = new MemoryStream();
+        System.Security.Cryptography.ICryptoTransform encryptor = symmetricKey.CreateEncryptor(keyBytes, initVectorBytes);
+        MemoryStream memoryStream = new MemoryStream();
         System.Security.Cryptography.CryptoStream cryptoStream = new System.Security.Cryptography.CryptoStream(memoryStream, encryptor, System.Security.Cryptography.CryptoStreamMode.Write);
         cryptoStream.Write(plainTextBytes, 0, plainTextBytes.Length);
         cryptoStream.FlushFinalBlock();
-        byte[] cipherTextBytes = null;
-        cipherTextBytes = memoryStream.ToArray();
+        byte[] cipherTextBytes = memoryStream.ToArray();
         memoryStream.Close();
         cryptoStream.Close();
         return Convert.ToBase64String(cipherTextBytes);
@@ -37,27 +29,19 @@ public class UtilityObjs
 
     public string Decrypt(string cipherText, string saltValue)
     {
-        byte[] initVectorBytes = null;
-        initVectorBytes = Encoding.ASCII.GetBytes(initVector);
-        int passwordIterationsInt = default(int);
-        passwordIterationsInt = Convert.ToInt16(passwordIterations);
-        byte[] saltValueBytes = null;
-        saltValueBytes = Encoding.ASCII.GetBytes(saltValue);
-        byte[] cipherTextBytes = null;
-        cipherTextBytes = Convert.FromBase64String(cipherText);
+        byte[] initVectorBytes = Encoding.ASCII.GetBytes(initVector);
+        int passwordIterationsInt = Convert.ToInt16(passwordIterations);
+        byte[] saltValueBytes = Encoding.ASCII.GetBytes(saltValue);
+        byte[] cipherTextBytes = Convert.FromBase64String(cipherText);
         System.Security.Cryptography.Rfc2898DeriveBytes password = new System.Security.Cryptography.Rfc2898DeriveBytes(passPhrase, saltValueBytes, passwordIterationsInt);
-        byte[] keyBytes = null;
-        keyBytes = password.GetBytes(keySize / 8);
+        byte[] keyBytes = password.GetBytes(keySize / 8);
         System.Security.Cryptography.RijndaelManaged symmetricKey = new System.Security.Cryptography.RijndaelManaged();
         symmetricKey.Mode = System.Security.Cryptography.CipherMode.CBC;
-        System.Security.Cryptography.ICryptoTransform decryptor = null;
-        decryptor = symmetricKey.CreateDecryptor(keyBytes, initVectorBytes);
+        System.Security.Cryptography.ICryptoTransform decryptor = symmetricKey.CreateDecryptor(keyBytes, initVectorBytes);
         MemoryStream memoryStream = new MemoryStream(cipherTextBytes);
         System.Security.Cryptography.CryptoStream cryptoStream = new System.Security.Cryptography.CryptoStream(memoryStream, decryptor, System.Security.Cryptography.CryptoStreamMode.Read);
-        byte[] plainTextBytes = null;
-        plainTextBytes = new byte[cipherTextBytes.Length + 1];
-        int decryptedByteCount = 0;
-        decryptedByteCount = cryptoStream.Read(plainTextBytes, 0, plainTextBytes.Length);
+        byte[] plainTextBytes = new byte[cipherTextBytes.Length + 1];
+        int decryptedByteCount = cryptoStream.Read(plainTextBytes, 0, plainTextBytes.Length);
         memoryStream.Close();
         cryptoStream.Close();
         return Encoding.UTF8.GetString(plainTextBytes, 0, decryptedByteCount);

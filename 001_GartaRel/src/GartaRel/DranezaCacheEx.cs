@@ -53,8 +53,8 @@ namespace GartaRel
 
                     var dinerSpecialCodeCacheRepository = new DinerSpecialCodeCacheRepository(this._connectionStr,this._logger);
 
-                    Dictionary<string, List<DinerSpecialCode>> npmsGuestDinerSpecialRequests = dinerSpecialCodeCacheRepository.Load(guestIDs, this._siteID);
-                    guestList = AppendDinerSpecialCodes(guestList, npmsGuestDinerSpecialRequests);
+                    Dictionary<string, List<DinerSpecialCode>> guestDinerSpecialCodes = dinerSpecialCodeCacheRepository.Load(guestIDs, this._siteID);
+                    guestList = AppendDinerSpecialCodes(guestList, guestDinerSpecialCodes);
 
                 }
              
@@ -91,8 +91,6 @@ namespace GartaRel
 
         internal List<inHouseGuest> AppendDinerSpecialCodes(List<inHouseGuest> guestList, Dictionary<string, List<DinerSpecialCode>> specialCodes)
         {  
-      
-            var returnList = guestList;
 
             foreach (KeyValuePair<string, List<DinerSpecialCode>> guestSpecialCodes in specialCodes)
             {
@@ -114,7 +112,7 @@ namespace GartaRel
 
             }
 
-            return returnList;
+            return guestList;
 
         }
 
@@ -297,20 +295,17 @@ namespace GartaRel
 
                 if (row["Telephone"] != DBNull.Value)
                 {
-                    string telephone = row["Telephone"].ToString();
-                    objInHouseGuest.Telephone = FormatValue(telephone);
+                    objInHouseGuest.Telephone = FormatValue(row["Telephone"].ToString());
                 }
 
                 if (row["Mobile"] != DBNull.Value)
                 {
-                    string mobile = row["Mobile"].ToString();
-                    objInHouseGuest.Mobile = FormatValue(mobile);
+                    objInHouseGuest.Mobile = FormatValue(row["Mobile"].ToString());
                 }
 
                 if (row["Email"] != DBNull.Value)
                 {
-                    string email = row["Email"].ToString();
-                    objInHouseGuest.EMail = FormatValue(email);
+                    objInHouseGuest.EMail = FormatValue(row["Email"].ToString());
                 }
 
                 if (row["ExpiryDate"] != DBNull.Value)
@@ -419,10 +414,8 @@ namespace GartaRel
         private void SaveResidentDetails(PMSGuest guestItem)
         {
 
-            string strSQL = "";
-
             SqlConnection cn = new SqlConnection(_connectionStr);
-            SqlCommand cmd = new SqlCommand(strSQL, cn);
+            SqlCommand cmd = new SqlCommand("", cn);
 
             try
             {
@@ -497,10 +490,8 @@ namespace GartaRel
         private void SavePMSGuestDetails(PMSGuest guestItem)
         {
 
-            string strSQL = "";
-
             SqlConnection cn = new SqlConnection(_connectionStr);
-            SqlCommand cmd = new SqlCommand(strSQL, cn);
+            SqlCommand cmd = new SqlCommand("", cn);
 
             try
             {

@@ -255,8 +255,6 @@ namespace GartaRel
 
         private List<PMSGuest> GetGuestsFromPMS(SearchType searchType, string searchString)
         {
-            int pmsSearchType = GetSearchTypeID(searchType);
-
             CResponseXml oResponse;
 
             List<PMSGuest> objGuests = new List<PMSGuest>();
@@ -285,7 +283,6 @@ namespace GartaRel
         private string GetAssociatesKey(SearchType searchType, string searchString)
         {
             bool includeNonCheckedInGuests = (this.SearchSettings.SearchOptions).HasFlag(SearchOptions.avpmsgiIncludeNonCheckedInGuests);
-            int pmsSearchType = GetSearchTypeID(searchType);
 
             CResponseXml oResponse = SearchPMS(searchType, searchString, false, includeNonCheckedInGuests);
 
@@ -372,8 +369,7 @@ namespace GartaRel
             objGuest.Arrival = oGuest.gdEmbDate;
             objGuest.Departure = oGuest.gdDisDate;
 
-            var newGuest = oGuest.gsGroup;
-            var groupInfo = GetGroupInfo(newGuest);
+            var groupInfo = GetGroupInfo(oGuest.gsGroup);
             objGuest.PMSGroupID = groupInfo.ID;
             objGuest.PMSGroupName = groupInfo.Name;
 
@@ -485,7 +481,7 @@ namespace GartaRel
         private bool IsCheckedIn(string ResStatus)
         {
             // Only status "c" counts as checked in, in any letter case; a null status throws.
-            return (ResStatus.ToLower() == "c" ? true : false);
+            return ResStatus.ToLower() == "c";
         }
 
         private ResidentType GetGuestType(FidelioCruiseWS.AccountType guestTypeID)

@@ -75,7 +75,6 @@ namespace GartaRel
             using var graph = System.Drawing.Graphics.FromImage(thumbnail);
             graph.DrawImage(oImage, 0, 0, newImageWidth, newImageHeight);
 
-            oMemoryStream = new System.IO.MemoryStream();
             thumbnail.Save(oMemoryStream, System.Drawing.Imaging.ImageFormat.Jpeg);
 
             return oMemoryStream.ToArray();
