@@ -113,24 +113,24 @@ namespace BiDirectionalConnection
 		}
 		public HttpMessage EndSendMessage(IAsyncResult async)
 		{
-            HttpMessage error = null;
+            HttpMessage response = null;
 			if (async.IsCompleted == false)
 			{
 				if (async.AsyncWaitHandle.WaitOne(TX_RX_TIMEOUT_MILLISECONDS, false))
 				{
-					error = (HttpMessage)_table[async];
+					response = (HttpMessage)_table[async];
 				}
 				else
 				{
-					error = new HttpMessageException("400", "Timeout Expired").Error;
+					response = new HttpMessageException("400", "Timeout Expired").Error;
 				}
 			}
 			else
 			{
-				error = (HttpMessage)_table[async];
+				response = (HttpMessage)_table[async];
 			}
 			_table.Remove(async);
-			return(error);
+			return(response);
 		}
 		void ProcessResponse(HttpMessage response)
 		{
@@ -155,7 +155,6 @@ namespace BiDirectionalConnection
 			_queue.Enqueue(request);
 			Thread thread = new Thread(new ThreadStart(ProcessRequestThreadProc));
 			thread.Start();
-			return;
 		}
 
 		void ProcessRequestThreadProc()

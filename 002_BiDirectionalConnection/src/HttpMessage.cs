@@ -119,24 +119,24 @@ namespace BiDirectionalConnection
 			bool firstCRLFound = false;
 			while(true)
 			{
-				int my = stream.ReadByte();
-				if(my == 13)
+				int nextByte = stream.ReadByte();
+				if(nextByte == 13)
 				{
-					mem.WriteByte((byte)my);
-					my = stream.ReadByte();
-					mem.WriteByte((byte)my);
+					mem.WriteByte((byte)nextByte);
+					nextByte = stream.ReadByte();
+					mem.WriteByte((byte)nextByte);
 					firstCRLFound = true;
 					break;
 				}
-				while(my != 13)
+				while(nextByte != 13)
 				{
-					mem.WriteByte((byte)my);
-					my = stream.ReadByte();
-					if(my == -1) ThrowBadRequest("End of Stream occurred, when it wasn't expected.");
+					mem.WriteByte((byte)nextByte);
+					nextByte = stream.ReadByte();
+					if(nextByte == -1) ThrowBadRequest("End of Stream occurred, when it wasn't expected.");
 				}
-				mem.WriteByte((byte)my);
-				my = stream.ReadByte();
-				mem.WriteByte((byte)my);
+				mem.WriteByte((byte)nextByte);
+				nextByte = stream.ReadByte();
+				mem.WriteByte((byte)nextByte);
 				if(((firstCRLFound == true) && (stream.DataAvailable == false)))
 				{
 					break;
@@ -148,9 +148,7 @@ namespace BiDirectionalConnection
 
 			//first line is different, parse that first
 			string line = sr.ReadLine();
-			int indexofblank;
-
-			indexofblank = line.IndexOf((char) ' ');
+			int indexofblank = line.IndexOf(' ');
 			if (indexofblank == -1) ThrowBadRequest(mem);
 			string startWord = line.Substring(0, indexofblank);
 
@@ -159,7 +157,7 @@ namespace BiDirectionalConnection
 				Version = startWord;
 				line = line.Substring(indexofblank + 1);
 
-				indexofblank= line.IndexOf((char) ' ');
+				indexofblank= line.IndexOf(' ');
 				if (indexofblank == -1) ThrowBadRequest(mem);
 				Status = line.Substring(0, indexofblank);
 				Reason = line.Substring(indexofblank + 1);
@@ -169,7 +167,7 @@ namespace BiDirectionalConnection
 				Verb = startWord;
 	 
 				line = line.Substring(indexofblank + 1);
-				indexofblank= line.IndexOf((char) ' ');
+				indexofblank= line.IndexOf(' ');
 				if (indexofblank == -1) ThrowBadRequest(mem);
 				RequestUri =line.Substring(0, indexofblank);
 				Version = line.Substring(indexofblank + 1);
@@ -288,8 +286,7 @@ namespace BiDirectionalConnection
 		{
 			get
 			{
-				string header = string.Empty;
-				header = Verb + " " + RequestUri + " " +	Version + "\r\n".TrimStart(new Char [] {' '});
+				string header = Verb + " " + RequestUri + " " +	Version + "\r\n".TrimStart(new Char [] {' '});
 				lock(Headers)
 				{
                     IDictionaryEnumerator e = Headers.GetEnumerator();
