@@ -276,12 +276,12 @@ Public Class POSMessagingClientManager
 
     Private Sub BrokenSleep(ByVal SleepForMilliSeconds As Long)
 
-        Dim intVariableI As Long = 0
+        Dim lngMilliseconds As Long = 0
 
         ' The loop runs from 0 to the interval inclusive, one second per pass, so 5000 ms gives
         ' passes at 0, 1000, …, 5000: six one-second sleeps. Zero still sleeps one second. The
         ' stop flag is checked before each sleep, so a stop is seen within about a second.
-        For intVariableI = 0 To SleepForMilliSeconds Step 1000
+        For lngMilliseconds = 0 To SleepForMilliSeconds Step 1000
 
             If Me.mblnStopRequested Then
                 Exit For
