@@ -517,7 +517,7 @@ Public Class DinerServiceInfo
     ''' The element is written only when a date is set.
     ''' </summary>
     Public Function ShouldSerializeDateOfBirth() As Boolean
-        Return DateOfBirth.HasValue AndAlso DateOfBirth.HasValue
+        Return DateOfBirth.HasValue
     End Function
 
     ''' <summary>
@@ -539,7 +539,7 @@ Public Class DinerServiceInfo
     End Function
 
     Public Function ShouldSerializeAnniversary() As Boolean
-        Return Anniversary.HasValue AndAlso Anniversary.HasValue
+        Return Anniversary.HasValue
     End Function
 
     Public Function ShouldSerializeAnniversaryDay() As Boolean
