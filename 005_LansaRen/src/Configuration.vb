@@ -176,7 +176,6 @@ Public Class Configuration
                     Return 100
                 Case POS_DEFAULT_TIMEOUT_SECS
                     Return 20
-                ' Real-time notifications are off by default.
                 Case POS_NOTIFICATIONS
                     'Real time notifications turned off by default
                     Return False

@@ -22,17 +22,17 @@ Partial Class frmTest
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.Button1 = New System.Windows.Forms.Button
+        Me.btnGetTables = New System.Windows.Forms.Button
         Me.txtTables = New System.Windows.Forms.TextBox
-        Me.Button2 = New System.Windows.Forms.Button
+        Me.btnGetServers = New System.Windows.Forms.Button
         Me.txtTrx = New System.Windows.Forms.TextBox
-        Me.Button3 = New System.Windows.Forms.Button
+        Me.btnGetTransactions = New System.Windows.Forms.Button
         Me.txtBillingIDs = New System.Windows.Forms.TextBox
         Me.Label1 = New System.Windows.Forms.Label
-        Me.Button5 = New System.Windows.Forms.Button
+        Me.btnGetBillDetails = New System.Windows.Forms.Button
         Me.Label8 = New System.Windows.Forms.Label
         Me.txtBillingID = New System.Windows.Forms.TextBox
-        Me.Button7 = New System.Windows.Forms.Button
+        Me.btnGetCashBackScheme = New System.Windows.Forms.Button
         Me.Label9 = New System.Windows.Forms.Label
         Me.txtURL = New System.Windows.Forms.TextBox
         Me.Label10 = New System.Windows.Forms.Label
@@ -43,24 +43,24 @@ Partial Class frmTest
         Me.TabPage1 = New System.Windows.Forms.TabPage
         Me.TabPage3 = New System.Windows.Forms.TabPage
         Me.TabPage2 = New System.Windows.Forms.TabPage
-        Me.Button4 = New System.Windows.Forms.Button
-        Me.TextBox1 = New System.Windows.Forms.TextBox
+        Me.btnGetBillStatus = New System.Windows.Forms.Button
+        Me.txtStatusBillingIDs = New System.Windows.Forms.TextBox
         Me.Label2 = New System.Windows.Forms.Label
-        Me.TextBox2 = New System.Windows.Forms.TextBox
+        Me.txtBillStatuses = New System.Windows.Forms.TextBox
         Me.TabControl1.SuspendLayout()
         Me.TabPage1.SuspendLayout()
         Me.TabPage3.SuspendLayout()
         Me.TabPage2.SuspendLayout()
         Me.SuspendLayout()
         '
-        'Button1
+        'btnGetTables
         '
-        Me.Button1.Location = New System.Drawing.Point(6, 7)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(118, 28)
-        Me.Button1.TabIndex = 0
-        Me.Button1.Text = "Get Tables"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btnGetTables.Location = New System.Drawing.Point(6, 7)
+        Me.btnGetTables.Name = "btnGetTables"
+        Me.btnGetTables.Size = New System.Drawing.Size(118, 28)
+        Me.btnGetTables.TabIndex = 0
+        Me.btnGetTables.Text = "Get Tables"
+        Me.btnGetTables.UseVisualStyleBackColor = True
         '
         'txtTables
         '
@@ -75,14 +75,14 @@ Partial Class frmTest
         Me.txtTables.Size = New System.Drawing.Size(817, 405)
         Me.txtTables.TabIndex = 1
         '
-        'Button2
+        'btnGetServers
         '
-        Me.Button2.Location = New System.Drawing.Point(130, 7)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(118, 28)
-        Me.Button2.TabIndex = 2
-        Me.Button2.Text = "Get Servers"
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.btnGetServers.Location = New System.Drawing.Point(130, 7)
+        Me.btnGetServers.Name = "btnGetServers"
+        Me.btnGetServers.Size = New System.Drawing.Size(118, 28)
+        Me.btnGetServers.TabIndex = 2
+        Me.btnGetServers.Text = "Get Servers"
+        Me.btnGetServers.UseVisualStyleBackColor = True
         '
         'txtTrx
         '
@@ -97,14 +97,14 @@ Partial Class frmTest
         Me.txtTrx.Size = New System.Drawing.Size(817, 408)
         Me.txtTrx.TabIndex = 5
         '
-        'Button3
+        'btnGetTransactions
         '
-        Me.Button3.Location = New System.Drawing.Point(188, 7)
-        Me.Button3.Name = "Button3"
-        Me.Button3.Size = New System.Drawing.Size(118, 28)
-        Me.Button3.TabIndex = 4
-        Me.Button3.Text = "Get Transactions"
-        Me.Button3.UseVisualStyleBackColor = True
+        Me.btnGetTransactions.Location = New System.Drawing.Point(188, 7)
+        Me.btnGetTransactions.Name = "btnGetTransactions"
+        Me.btnGetTransactions.Size = New System.Drawing.Size(118, 28)
+        Me.btnGetTransactions.TabIndex = 4
+        Me.btnGetTransactions.Text = "Get Transactions"
+        Me.btnGetTransactions.UseVisualStyleBackColor = True
         '
         'txtBillingIDs
         '
@@ -123,14 +123,14 @@ Partial Class frmTest
         Me.Label1.TabIndex = 7
         Me.Label1.Text = "Billing IDs:"
         '
-        'Button5
+        'btnGetBillDetails
         '
-        Me.Button5.Location = New System.Drawing.Point(503, 7)
-        Me.Button5.Name = "Button5"
-        Me.Button5.Size = New System.Drawing.Size(118, 28)
-        Me.Button5.TabIndex = 24
-        Me.Button5.Text = "Get Bill Details"
-        Me.Button5.UseVisualStyleBackColor = True
+        Me.btnGetBillDetails.Location = New System.Drawing.Point(503, 7)
+        Me.btnGetBillDetails.Name = "btnGetBillDetails"
+        Me.btnGetBillDetails.Size = New System.Drawing.Size(118, 28)
+        Me.btnGetBillDetails.TabIndex = 24
+        Me.btnGetBillDetails.Text = "Get Bill Details"
+        Me.btnGetBillDetails.UseVisualStyleBackColor = True
         '
         'Label8
         '
@@ -149,14 +149,14 @@ Partial Class frmTest
         Me.txtBillingID.TabIndex = 25
         Me.txtBillingID.Text = "1"
         '
-        'Button7
+        'btnGetCashBackScheme
         '
-        Me.Button7.Location = New System.Drawing.Point(254, 7)
-        Me.Button7.Name = "Button7"
-        Me.Button7.Size = New System.Drawing.Size(138, 28)
-        Me.Button7.TabIndex = 29
-        Me.Button7.Text = "Get Cash Back Scheme"
-        Me.Button7.UseVisualStyleBackColor = True
+        Me.btnGetCashBackScheme.Location = New System.Drawing.Point(254, 7)
+        Me.btnGetCashBackScheme.Name = "btnGetCashBackScheme"
+        Me.btnGetCashBackScheme.Size = New System.Drawing.Size(138, 28)
+        Me.btnGetCashBackScheme.TabIndex = 29
+        Me.btnGetCashBackScheme.Text = "Get Cash Back Scheme"
+        Me.btnGetCashBackScheme.UseVisualStyleBackColor = True
         '
         'Label9
         '
@@ -224,9 +224,9 @@ Partial Class frmTest
         'TabPage1
         '
         Me.TabPage1.Controls.Add(Me.txtTables)
-        Me.TabPage1.Controls.Add(Me.Button1)
-        Me.TabPage1.Controls.Add(Me.Button2)
-        Me.TabPage1.Controls.Add(Me.Button7)
+        Me.TabPage1.Controls.Add(Me.btnGetTables)
+        Me.TabPage1.Controls.Add(Me.btnGetServers)
+        Me.TabPage1.Controls.Add(Me.btnGetCashBackScheme)
         Me.TabPage1.Location = New System.Drawing.Point(4, 22)
         Me.TabPage1.Name = "TabPage1"
         Me.TabPage1.Padding = New System.Windows.Forms.Padding(3)
@@ -237,10 +237,10 @@ Partial Class frmTest
         '
         'TabPage3
         '
-        Me.TabPage3.Controls.Add(Me.Button3)
+        Me.TabPage3.Controls.Add(Me.btnGetTransactions)
         Me.TabPage3.Controls.Add(Me.txtBillingIDs)
         Me.TabPage3.Controls.Add(Me.Label1)
-        Me.TabPage3.Controls.Add(Me.Button5)
+        Me.TabPage3.Controls.Add(Me.btnGetBillDetails)
         Me.TabPage3.Controls.Add(Me.txtBillingID)
         Me.TabPage3.Controls.Add(Me.Label8)
         Me.TabPage3.Controls.Add(Me.txtTrx)
@@ -253,10 +253,10 @@ Partial Class frmTest
         '
         'TabPage2
         '
-        Me.TabPage2.Controls.Add(Me.Button4)
-        Me.TabPage2.Controls.Add(Me.TextBox1)
+        Me.TabPage2.Controls.Add(Me.btnGetBillStatus)
+        Me.TabPage2.Controls.Add(Me.txtStatusBillingIDs)
         Me.TabPage2.Controls.Add(Me.Label2)
-        Me.TabPage2.Controls.Add(Me.TextBox2)
+        Me.TabPage2.Controls.Add(Me.txtBillStatuses)
         Me.TabPage2.Location = New System.Drawing.Point(4, 22)
         Me.TabPage2.Name = "TabPage2"
         Me.TabPage2.Padding = New System.Windows.Forms.Padding(3)
@@ -265,22 +265,22 @@ Partial Class frmTest
         Me.TabPage2.Text = "Getting Bill Status"
         Me.TabPage2.UseVisualStyleBackColor = True
         '
-        'Button4
+        'btnGetBillStatus
         '
-        Me.Button4.Location = New System.Drawing.Point(705, 7)
-        Me.Button4.Name = "Button4"
-        Me.Button4.Size = New System.Drawing.Size(118, 28)
-        Me.Button4.TabIndex = 8
-        Me.Button4.Text = "Get Bill Status"
-        Me.Button4.UseVisualStyleBackColor = True
+        Me.btnGetBillStatus.Location = New System.Drawing.Point(705, 7)
+        Me.btnGetBillStatus.Name = "btnGetBillStatus"
+        Me.btnGetBillStatus.Size = New System.Drawing.Size(118, 28)
+        Me.btnGetBillStatus.TabIndex = 8
+        Me.btnGetBillStatus.Text = "Get Bill Status"
+        Me.btnGetBillStatus.UseVisualStyleBackColor = True
         '
-        'TextBox1
+        'txtStatusBillingIDs
         '
-        Me.TextBox1.Location = New System.Drawing.Point(72, 12)
-        Me.TextBox1.Name = "TextBox1"
-        Me.TextBox1.Size = New System.Drawing.Size(627, 21)
-        Me.TextBox1.TabIndex = 10
-        Me.TextBox1.Text = "1"
+        Me.txtStatusBillingIDs.Location = New System.Drawing.Point(72, 12)
+        Me.txtStatusBillingIDs.Name = "txtStatusBillingIDs"
+        Me.txtStatusBillingIDs.Size = New System.Drawing.Size(627, 21)
+        Me.txtStatusBillingIDs.TabIndex = 10
+        Me.txtStatusBillingIDs.Text = "1"
         '
         'Label2
         '
@@ -291,18 +291,18 @@ Partial Class frmTest
         Me.Label2.TabIndex = 11
         Me.Label2.Text = "Billing IDs:"
         '
-        'TextBox2
+        'txtBillStatuses
         '
-        Me.TextBox2.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+        Me.txtBillStatuses.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                     Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
-        Me.TextBox2.Font = New System.Drawing.Font("Courier New", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.TextBox2.Location = New System.Drawing.Point(6, 41)
-        Me.TextBox2.Multiline = True
-        Me.TextBox2.Name = "TextBox2"
-        Me.TextBox2.ScrollBars = System.Windows.Forms.ScrollBars.Both
-        Me.TextBox2.Size = New System.Drawing.Size(817, 408)
-        Me.TextBox2.TabIndex = 9
+        Me.txtBillStatuses.Font = New System.Drawing.Font("Courier New", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtBillStatuses.Location = New System.Drawing.Point(6, 41)
+        Me.txtBillStatuses.Multiline = True
+        Me.txtBillStatuses.Name = "txtBillStatuses"
+        Me.txtBillStatuses.ScrollBars = System.Windows.Forms.ScrollBars.Both
+        Me.txtBillStatuses.Size = New System.Drawing.Size(817, 408)
+        Me.txtBillStatuses.TabIndex = 9
         '
         'frmTest
         '
@@ -333,17 +333,17 @@ Partial Class frmTest
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btnGetTables As System.Windows.Forms.Button
     Friend WithEvents txtTables As System.Windows.Forms.TextBox
-    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents btnGetServers As System.Windows.Forms.Button
     Friend WithEvents txtTrx As System.Windows.Forms.TextBox
-    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents btnGetTransactions As System.Windows.Forms.Button
     Friend WithEvents txtBillingIDs As System.Windows.Forms.TextBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents Button5 As System.Windows.Forms.Button
+    Friend WithEvents btnGetBillDetails As System.Windows.Forms.Button
     Friend WithEvents Label8 As System.Windows.Forms.Label
     Friend WithEvents txtBillingID As System.Windows.Forms.TextBox
-    Friend WithEvents Button7 As System.Windows.Forms.Button
+    Friend WithEvents btnGetCashBackScheme As System.Windows.Forms.Button
     Friend WithEvents Label9 As System.Windows.Forms.Label
     Friend WithEvents txtURL As System.Windows.Forms.TextBox
     Friend WithEvents Label10 As System.Windows.Forms.Label
@@ -354,8 +354,8 @@ Partial Class frmTest
     Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
-    Friend WithEvents Button4 As System.Windows.Forms.Button
-    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents btnGetBillStatus As System.Windows.Forms.Button
+    Friend WithEvents txtStatusBillingIDs As System.Windows.Forms.TextBox
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
+    Friend WithEvents txtBillStatuses As System.Windows.Forms.TextBox
 End Class

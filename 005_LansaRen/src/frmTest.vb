@@ -15,7 +15,7 @@ Public Class frmTest
 
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub btnGetTables_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetTables.Click
         Dim svc As New LansaRen.net.draneza.epos.VendorEPOSWS
         Try
             svc.Url = txtURL.Text
@@ -48,10 +48,10 @@ Public Class frmTest
         End Try
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+    Private Sub btnGetServers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetServers.Click
         Dim svc As New LansaRen.net.draneza.epos.VendorEPOSWS
         Try
-            ' Cleared before the call, so a failed request leaves the box empty. Button1 clears
+            ' Cleared before the call, so a failed request leaves the box empty. btnGetTables clears
             ' only after its call succeeds, so its old text stays on failure.
             txtTables.Text = ""
             svc.Url = txtURL.Text
@@ -70,7 +70,7 @@ Public Class frmTest
         End Try
     End Sub
 
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+    Private Sub btnGetTransactions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetTransactions.Click
         ' Split gives a one-element array even for "1" or for empty text (one empty string).
         ' Spaces are not trimmed, so "1, 2" sends " 2".
         Dim svc As New LansaRen.net.draneza.epos.VendorEPOSWS, B() As String = Split(txtBillingIDs.Text, ",")
@@ -83,14 +83,14 @@ Public Class frmTest
             Else
                 t = svc.GetTransactionsMS(GetPOSLocator(txtID.Text, txtQualifier.Text), B)
             End If
-            ' txtTrx is shared with Button5, and each button replaces the other's output.
+            ' txtTrx is shared with btnGetBillDetails, and each button replaces the other's output.
             txtTrx.Text = SalesItemsToString(t.SalesItems) & SettlementsToString(t.Settlements)
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
     End Sub
 
-    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
+    Private Sub btnGetBillDetails_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetBillDetails.Click
         Dim svc As New LansaRen.net.draneza.epos.VendorEPOSWS
         Try
             svc.Url = txtURL.Text
@@ -233,7 +233,7 @@ Public Class frmTest
         Return strRet
     End Function
 
-    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
+    Private Sub btnGetCashBackScheme_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetCashBackScheme.Click
         Dim svc As New LansaRen.net.draneza.epos.VendorEPOSWS
         Try
             svc.Url = txtURL.Text
@@ -249,7 +249,7 @@ Public Class frmTest
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Me.Button2_Click(sender, e)
+        Me.btnGetServers_Click(sender, e)
     End Sub
 
     Private Function GetPOSLocator(ByVal Identifier As String, ByVal Qualifier As String) As net.draneza.epos.POSLocator
@@ -262,8 +262,8 @@ Public Class frmTest
         Return pl
     End Function
 
-    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
-        Dim svc As New LansaRen.net.draneza.epos.VendorEPOSWS, B() As String = Split(TextBox1.Text, ",")
+    Private Sub btnGetBillStatus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetBillStatus.Click
+        Dim svc As New LansaRen.net.draneza.epos.VendorEPOSWS, B() As String = Split(txtStatusBillingIDs.Text, ",")
         Try
             svc.Url = txtURL.Text
 
@@ -279,7 +279,7 @@ Public Class frmTest
                 ' the ID and colon on that line.
                 sb.AppendLine(bsi.BillingID & ": " & System.Enum.GetName(GetType(net.draneza.epos.BillingStatus), bsi.Status))
             Next
-            TextBox2.Text = sb.ToString()
+            txtBillStatuses.Text = sb.ToString()
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try

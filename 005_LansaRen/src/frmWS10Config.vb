@@ -29,9 +29,9 @@ Public Class frmWS10Config
             txtRefreshInterval.Text = .CachedServersRefreshInterval
 
             Select Case .GetBillDetailsMode
-                Case "Manual"
+                Case Configuration.POS_GET_BILL_DETAILS_MODE_AUTO
                     radAutomatically.Checked = True
-                Case "Auto"
+                Case Configuration.POS_GET_BILL_DETAILS_MODE_MANUAL
                     radManually.Checked = True
                 ' Any other mode, including an empty one, shows Not Implemented and is saved back
                 ' as "NotImplemented".
@@ -44,13 +44,13 @@ Public Class frmWS10Config
 
             chkPOSNotifications.Checked = .POSNotifications
 
-            If .MealStatusNotificationsForGroups = "Highest" Then
+            If .MealStatusNotificationsForGroups = Configuration.POS_MS_NOTIFICATIONS_FOR_GROUPS_HIGHEST Then
                 radHighest.Checked = True
             Else
                 radLatest.Checked = True
             End If
 
-            If .TableNotificationsForGroups = "All" Then
+            If .TableNotificationsForGroups = Configuration.POS_T_NOTIFICATION_FOR_GROUPS_ALL Then
                 radAll.Checked = True
             Else
                 radAny.Checked = True
@@ -78,24 +78,24 @@ Public Class frmWS10Config
                 .CacheServers = chkCacheServers.Checked
                 .CachedServersRefreshInterval = txtRefreshInterval.Text
                 If radAutomatically.Checked Then
-                    .GetBillDetailsMode = "Manual"
+                    .GetBillDetailsMode = Configuration.POS_GET_BILL_DETAILS_MODE_AUTO
                 ElseIf radManually.Checked Then
-                    .GetBillDetailsMode = "Auto"
+                    .GetBillDetailsMode = Configuration.POS_GET_BILL_DETAILS_MODE_MANUAL
                 Else
-                    .GetBillDetailsMode = "NotImplemented"
+                    .GetBillDetailsMode = Configuration.POS_GET_BILL_DETAILS_MODE_NOT_IMPLEMENTED
                 End If
                 .GetTransactionsImplemented = chkTxImplemented.Checked
                 .GetTransactionsTimeOutSecs = txtTxTimeOutSecs.Text
                 .POSNotifications = chkPOSNotifications.Checked
                 If radHighest.Checked Then
-                    .MealStatusNotificationsForGroups = "Highest"
+                    .MealStatusNotificationsForGroups = Configuration.POS_MS_NOTIFICATIONS_FOR_GROUPS_HIGHEST
                 Else
-                    .MealStatusNotificationsForGroups = "Latest"
+                    .MealStatusNotificationsForGroups = Configuration.POS_MS_NOTIFICATIONS_FOR_GROUPS_LATEST
                 End If
                 If radAll.Checked Then
-                    .TableNotificationsForGroups = "All"
+                    .TableNotificationsForGroups = Configuration.POS_T_NOTIFICATION_FOR_GROUPS_ALL
                 Else
-                    .TableNotificationsForGroups = "Any"
+                    .TableNotificationsForGroups = Configuration.POS_T_NOTIFICATION_FOR_GROUPS_ANY
                 End If
                 .ReAllocateTablesIfTablesConflict = chkReAllocate.Checked
             End With

@@ -99,7 +99,7 @@ Public Class LansaRenTests
                                                                   Assert.Equal(PosServiceUrl(), test.txtURL.Text)
                                                                   test.txtQualifier.Text = "HOTEL1"
                                                                   test.txtID.Text = "SPA"
-                                                                  test.Button1.PerformClick()
+                                                                  test.btnGetTables.PerformClick()
                                                                   strTables = test.txtTables.Text
                                                                   test.Close()
                                                               End Sub)
