@@ -132,18 +132,18 @@ Public Class frmTest
                 ' The format always gives at least five characters, e.g. 5 becomes "05.00" and
                 ' 1234.5 becomes "1,234.50". PadLeft(5) is only a minimum, so wide values shift
                 ' the columns after them.
-                strRet &= CType(s.BillingID, String).PadLeft(4) & _
+                strRet &= s.BillingID.PadLeft(4) & _
                     ": " & s.Time & _
                     ": " & ObjToString(s.Product).PadRight(34) & _
-                    ": " & CType(s.Department, String).PadRight(8) & _
-                    ": " & CType(s.Quantity, Decimal).ToString("#,#00.00").PadLeft(5) & _
-                    ": " & CType(s.Value, Decimal).ToString("#,#00.00").PadLeft(5) & _
-                    ": (" & CType(s.CurrencyCode, String) & "): " & CType(s.Tax, Decimal).ToString("#,#00.00").PadLeft(5) & _
-                    ": " & CType(s.Cost, Decimal).ToString("#,#00.00").PadLeft(5) & _
-                    ": " & CType(s.Points, Decimal).ToString("#,#00.00").PadLeft(5) & _
+                    ": " & s.Department.PadRight(8) & _
+                    ": " & s.Quantity.ToString("#,#00.00").PadLeft(5) & _
+                    ": " & s.Value.ToString("#,#00.00").PadLeft(5) & _
+                    ": (" & s.CurrencyCode & "): " & s.Tax.ToString("#,#00.00").PadLeft(5) & _
+                    ": " & s.Cost.ToString("#,#00.00").PadLeft(5) & _
+                    ": " & s.Points.ToString("#,#00.00").PadLeft(5) & _
                     ": " & ObjToString(s.Recipe) & _
                     ": " & CType(s.CategoryOrder, Integer) & _
-                    ": " & CType(s.CategoryDescription, String) & _
+                    ": " & s.CategoryDescription & _
                     ": " & s.ListOrder & _
                     " :" & ObjToString(s.Menu) & vbCrLf
                 ' An analysis line is added only when AnalysisToString returns non-empty text.
@@ -175,10 +175,10 @@ Public Class frmTest
             strRet = "Order Items" & vbCrLf
             For Each s In objOrderItems
                 strRet &= s.Item.PadRight(34) & _
-                    ": " & CType(s.Quantity, Decimal).ToString("#,#00.00").PadLeft(5) & _
-                    ": " & CType(s.Price, Decimal).ToString("#,#00.00").PadLeft(5) & _
-                    " (" & CType(s.CurrencyCode, String) & "): " & CType(s.CategoryOrder, Integer) & _
-                    ": " & CType(s.CategoryDescription, String) & _
+                    ": " & s.Quantity.ToString("#,#00.00").PadLeft(5) & _
+                    ": " & s.Price.ToString("#,#00.00").PadLeft(5) & _
+                    " (" & s.CurrencyCode & "): " & CType(s.CategoryOrder, Integer) & _
+                    ": " & s.CategoryDescription & _
                     ": " & s.ListOrder & _
                     " :" & vbCrLf
                 ' Same sign rule as for sales items: a quantity of -1 at a price of -3.50 adds
@@ -201,12 +201,12 @@ Public Class frmTest
         If Not objSettlements Is Nothing Then
             strRet = "List of Settlements" & vbCrLf & "===================" & vbCrLf
             For Each s In objSettlements
-                strRet &= CType(s.BillingID, String).PadLeft(4) & _
+                strRet &= s.BillingID.PadLeft(4) & _
                     ": " & s.Time & _
                     ": " & ObjToString(s.SettlementType).PadRight(22) & _
-                    "/" & CType(s.SettlementClass, String) & _
-                    ": " & CType(s.Value, Decimal).ToString("#,#00.00").PadLeft(5) & _
-                    " (" & CType(s.CurrencyCode, String) & ")" & vbCrLf
+                    "/" & s.SettlementClass & _
+                    ": " & s.Value.ToString("#,#00.00").PadLeft(5) & _
+                    " (" & s.CurrencyCode & ")" & vbCrLf
                 ' Settlement values are summed as given, with no sign adjustment.
                 tot += s.Value
             Next
