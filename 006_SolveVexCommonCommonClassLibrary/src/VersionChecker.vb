@@ -28,7 +28,6 @@ Public Class VersionChecker
             ' The name and version sent are those of the assembly that called this method, not
             ' of this library.
             Dim objAssembly As Reflection.Assembly = Reflection.Assembly.GetCallingAssembly
-            Dim strName As String = objAssembly.Location
 
             objDatabaseConnection.Open()
 
