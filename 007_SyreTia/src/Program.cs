@@ -38,14 +38,13 @@ class Program
         collector.Capture( folderPath );
 
         List<FileManifestInfo> manifestInfos = new List<FileManifestInfo>();
-        FileManifestInfo? manifestInfo = null;
 
         foreach ( FileInfo fileInfo in collector.FileInfos )
         {
             FileVersionInfo fileVersionInfo = FileVersionInfo.GetVersionInfo( fileInfo.FullName );
             if ( fileVersionInfo.FileMajorPart + fileVersionInfo.FileMinorPart + fileVersionInfo.FileBuildPart != 0 )
             {
-                manifestInfo = new FileManifestInfo
+                FileManifestInfo manifestInfo = new FileManifestInfo
                 {
                     VersionMajor = fileVersionInfo.FileMajorPart,
                     VersionMinor = fileVersionInfo.FileMinorPart,
