@@ -89,10 +89,8 @@ Public Class OpenBillRequest
     ''' </summary>
     Public Sub AddDiner(ByVal strFolioNumber As String, ByVal strDiningPreferences As String, ByVal intInclusiveCovers As Integer, ByVal oMemberships As Object, ByVal strName As String, ByVal blnPrimary As Boolean, ByVal strRoomNumber As String, ByVal strVIPLevel As String)
         Dim objNewDiner As Diner
-        Dim objMembershipsConverted As Membership
 
         objNewDiner = New Diner()
-        objMembershipsConverted = New Membership
 
         objNewDiner.FolioNumber = strFolioNumber
         objNewDiner.DiningPreferences = strDiningPreferences
@@ -131,9 +129,9 @@ Public Class OpenBillRequest
         Try
             astrSplit = strPOSTableString.Split(",".ToCharArray(), 3)
 
-            objTable.AreaID = astrSplit(0).ToString
-            objTable.ID = astrSplit(1).ToString
-            objTable.Number = astrSplit(2).ToString
+            objTable.AreaID = astrSplit(0)
+            objTable.ID = astrSplit(1)
+            objTable.Number = astrSplit(2)
 
             GetTableFromSerializedString = objTable
 
